@@ -31,13 +31,13 @@ Partial Class FVorlagenVerwalten
         Me.FlowLayoutPanel3 = New System.Windows.Forms.FlowLayoutPanel()
         Me.cmdClose = New System.Windows.Forms.Button()
         Me.cmdSave = New System.Windows.Forms.Button()
-        Me.dgAusgabe = New ISH.ADGV.AdvancedDataGridView()
+        Me.dgAusgabe = New TORTERIO.ADGV.AdvancedDataGridView()
         Me.FlowLayoutPanel1 = New System.Windows.Forms.FlowLayoutPanel()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.cmbVorlage = New System.Windows.Forms.ComboBox()
         Me.cmdAddVorlage = New System.Windows.Forms.Button()
         Me.FlowLayoutPanel2 = New System.Windows.Forms.FlowLayoutPanel()
-        Me.DataGridFilterBox1 = New ISH.DataGridFilterBox()
+        Me.DataGridFilterBox1 = New TORTERIO.DataGridFilterBox()
         Me.lbAnzahl = New System.Windows.Forms.Label()
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         Me.cms = New System.Windows.Forms.ContextMenuStrip(Me.components)
@@ -132,7 +132,7 @@ Partial Class FVorlagenVerwalten
         Me.dgAusgabe.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.TableLayoutPanel1.SetColumnSpan(Me.dgAusgabe, 2)
         Me.dgAusgabe.ContextMenuStrip = Me.cms
-        Me.dgAusgabe.DefaultCellBehavior = ISH.ADGV.ADGVColumnHeaderCellBehavior.MenuStripNotAvailable
+        Me.dgAusgabe.DefaultCellBehavior = TORTERIO.ADGV.ADGVColumnHeaderCellBehavior.MenuStripNotAvailable
         DataGridViewCellStyle7.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle7.BackColor = System.Drawing.SystemColors.Window
         DataGridViewCellStyle7.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -140,7 +140,7 @@ Partial Class FVorlagenVerwalten
         DataGridViewCellStyle7.SelectionBackColor = System.Drawing.Color.Khaki
         DataGridViewCellStyle7.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle7.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
-        Me.dgAusgabe.DefaultDateTimeGrouping = ISH.ADGV.ADGVFilterMenuDateTimeGrouping.None
+        Me.dgAusgabe.DefaultDateTimeGrouping = TORTERIO.ADGV.ADGVFilterMenuDateTimeGrouping.None
         Me.dgAusgabe.EnableHeadersVisualStyles = False
         Me.dgAusgabe.Location = New System.Drawing.Point(0, 30)
         Me.dgAusgabe.Margin = New System.Windows.Forms.Padding(0)
@@ -281,8 +281,8 @@ Partial Class FVorlagenVerwalten
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents cmbVorlage As System.Windows.Forms.ComboBox
     Friend WithEvents FlowLayoutPanel2 As System.Windows.Forms.FlowLayoutPanel
-    Friend WithEvents dgAusgabe As ISH.ADGV.AdvancedDataGridView
-    Friend WithEvents DataGridFilterBox1 As ISH.DataGridFilterBox
+    Friend WithEvents dgAusgabe As TORTERIO.ADGV.AdvancedDataGridView
+    Friend WithEvents DataGridFilterBox1 As TORTERIO.DataGridFilterBox
     Friend WithEvents lbAnzahl As System.Windows.Forms.Label
     Friend WithEvents FlowLayoutPanel3 As System.Windows.Forms.FlowLayoutPanel
     Friend WithEvents cmdClose As System.Windows.Forms.Button

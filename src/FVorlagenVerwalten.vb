@@ -1,14 +1,14 @@
-Imports ISH
+Imports TORTERIO
 
 ''' <summary>
 ''' Lets the user tick properties for one report template and save them as a single
 ''' semicolon-separated liegid list per template.
 ''' </summary>
 Public Class FVorlagenVerwalten
-    Private m_ds As ISH.XMLStructure.ISHDataSource
+    Private m_ds As TORTERIO.XMLStructure.TORTERIODataSource
     Dim m_dt As DataTable
 
-    Public Sub New(ds As ISH.XMLStructure.ISHDataSource)
+    Public Sub New(ds As TORTERIO.XMLStructure.TORTERIODataSource)
 
         ' Dieser Aufruf ist für den Designer erforderlich.
         InitializeComponent()
@@ -36,10 +36,10 @@ Public Class FVorlagenVerwalten
         Try
             ' The checkbox column binds to the "chk" property, which LoadDaten adds to the table
             ' as the CHK column.
-            ISH.BLL.FMCommon.AddCheckboxColumnToDG(dgAusgabe, "colChk", "", "chk", 25, DataGridViewAutoSizeColumnsMode.None, False, True, False)
-            ISH.BLL.FMCommon.AddTextboxColumnToDG(dgAusgabe, "colLIEGID", "LIEGID", "LiegID", 100, 80, DataGridViewAutoSizeColumnsMode.None, False, True, "", DataGridViewContentAlignment.MiddleLeft, Nothing)
-            ISH.BLL.FMCommon.AddTextboxColumnToDG(dgAusgabe, "colObjekttyp", "Objekttyp", "objekttyp", 100, 100, DataGridViewAutoSizeColumnsMode.Fill, False, True, "", DataGridViewContentAlignment.MiddleLeft, Nothing)
-            ISH.BLL.FMCommon.AddTextboxColumnToDG(dgAusgabe, "colLiegenschaft", "Liegenschaft", "wirtschaftskoerper", 100, 100, DataGridViewAutoSizeColumnsMode.Fill, False, True, "", DataGridViewContentAlignment.MiddleLeft, Nothing)
+            TORTERIO.BLL.FMCommon.AddCheckboxColumnToDG(dgAusgabe, "colChk", "", "chk", 25, DataGridViewAutoSizeColumnsMode.None, False, True, False)
+            TORTERIO.BLL.FMCommon.AddTextboxColumnToDG(dgAusgabe, "colLIEGID", "LIEGID", "LiegID", 100, 80, DataGridViewAutoSizeColumnsMode.None, False, True, "", DataGridViewContentAlignment.MiddleLeft, Nothing)
+            TORTERIO.BLL.FMCommon.AddTextboxColumnToDG(dgAusgabe, "colObjekttyp", "Objekttyp", "objekttyp", 100, 100, DataGridViewAutoSizeColumnsMode.Fill, False, True, "", DataGridViewContentAlignment.MiddleLeft, Nothing)
+            TORTERIO.BLL.FMCommon.AddTextboxColumnToDG(dgAusgabe, "colLiegenschaft", "Liegenschaft", "wirtschaftskoerper", 100, 100, DataGridViewAutoSizeColumnsMode.Fill, False, True, "", DataGridViewContentAlignment.MiddleLeft, Nothing)
         Catch ex As Exception
             LogHandler.ShowError(GetType(FVorlagenVerwalten), "Fehler beim Laden der Struktur " & ex.Message, ex)
         End Try

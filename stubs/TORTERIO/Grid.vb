@@ -1,0 +1,158 @@
+' Stand-in for the host's grid controls (not the real host): a grid with a column filter and a
+' search box that filters the grid's rows.
+Namespace TORTERIO.ADGV
+    <Flags>
+    Public Enum ADGVColumnHeaderCellBehavior
+        EnableFilteringControl = 1
+        FilterPrompt = 2
+        SortEnhanced = 4
+        ShowUnfilterButton = 8
+        MenuStripNotAvailable = 16
+    End Enum
+
+    <Flags>
+    Public Enum ADGVFilterMenuDateTimeGrouping
+        None = 0
+        Days = 2
+        Months = 4
+        Years = 8
+    End Enum
+
+    ''' <summary>
+    ''' A grid whose column filter keeps the rows whose value in each filtered column equals the
+    ''' filter value. A double-click on a header filters that column to the current row's value, or
+    ''' lifts the filter of a filtered column.
+    ''' </summary>
+    Public Class AdvancedDataGridView
+        Inherits DataGridView
+
+        Private ReadOnly m_Filter As New Dictionary(Of String, String)
+        Friend Property SearchFilter As String = ""
+
+        Public Property DefaultCellBehavior As ADGVColumnHeaderCellBehavior
+        Public Property DefaultDateTimeGrouping As ADGVFilterMenuDateTimeGrouping
+        Public Property SortDescription As New Dictionary(Of String, String)
+
+        ''' <summary>One row (Spaltenname, Value) per filtered column, or Nothing without a filter.</summary>
+        Public Function GetFilter() As DataTable
+            If m_Filter.Count = 0 Then Return Nothing
+            Dim dt As New DataTable
+            dt.Columns.Add("Spaltenname")
+            dt.Columns.Add("Value")
+            For Each pair As KeyValuePair(Of String, String) In m_Filter
+                dt.Rows.Add(pair.Key, pair.Value)
+            Next
+            Return dt
+        End Function
+
+        Public Sub SetFilter(ByVal filter As DataTable)
+            m_Filter.Clear()
+            If filter IsNot Nothing Then
+                For Each row As DataRow In filter.Rows
+                    m_Filter(row("Spaltenname").ToString) = row("Value").ToString
+                Next
+            End If
+            ApplyFilter()
+        End Sub
+
+        Protected Overrides Sub OnColumnHeaderMouseDoubleClick(ByVal e As DataGridViewCellMouseEventArgs)
+            MyBase.OnColumnHeaderMouseDoubleClick(e)
+            Dim column As String = Columns(e.ColumnIndex).DataPropertyName
+            If column = "" Then Return
+            If m_Filter.ContainsKey(column) Then
+                m_Filter.Remove(column)
+            ElseIf CurrentRow IsNot Nothing Then
+                m_Filter(column) = Convert.ToString(CurrentRow.Cells(e.ColumnIndex).Value)
+            End If
+            ApplyFilter()
+        End Sub
+
+        Friend Sub ApplyFilter()
+            Dim table As DataTable = TryCast(DataSource, DataTable)
+            If table Is Nothing Then Return
+            Dim parts As New List(Of String)
+            For Each pair As KeyValuePair(Of String, String) In m_Filter
+                If table.Columns.Contains(pair.Key) Then parts.Add("Convert([" & pair.Key & "], 'System.String') = '" & pair.Value.Replace("'", "''") & "'")
+            Next
+            If SearchFilter <> "" Then parts.Add(SearchFilter)
+            table.DefaultView.RowFilter = String.Join(" AND ", parts.Select(Function(p) "(" & p & ")"))
+        End Sub
+    End Class
+End Namespace
+
+Namespace TORTERIO
+    ''' <summary>
+    ''' Search box: typed text keeps the grid's rows in which a shown column contains it, together
+    ''' with the grid's column filter; FilterLabel shows how many rows are shown.
+    ''' </summary>
+    Public Class DataGridFilterBox
+        Inherits UserControl
+
+        Private ReadOnly m_Text As New TextBox With {.Dock = DockStyle.Fill}
+        Private WithEvents m_Timer As New Timer With {.Interval = 250}
+        Private m_Grid As DataGridView
+
+        Public Sub New()
+            Controls.Add(m_Text)
+            AddHandler m_Text.TextChanged, Sub()
+                                               m_Timer.Stop()
+                                               m_Timer.Start()
+                                           End Sub
+        End Sub
+
+        Public Property Datagrid As DataGridView
+            Get
+                Return m_Grid
+            End Get
+            Set(ByVal value As DataGridView)
+                m_Grid = value
+                If value IsNot Nothing Then AddHandler value.DataBindingComplete, Sub() ShowCount()
+            End Set
+        End Property
+        Public Property ExcludeColumns As String() = New String() {}
+        Public Property FilterDelay As Integer
+            Get
+                Return m_Timer.Interval
+            End Get
+            Set(ByVal value As Integer)
+                m_Timer.Interval = Math.Max(1, value)
+            End Set
+        End Property
+        Public Property FilterLabel As Label
+        Public Property FilterPrefix As String
+        Public Property FilterPrefixOr As Boolean
+        Public Property ManualFilter As String
+        Public Property ManualFilterOr As Boolean
+        Public Property SetFiltertext As String
+
+        Private Sub m_Timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_Timer.Tick
+            m_Timer.Stop()
+            Dim table As DataTable = TryCast(m_Grid?.DataSource, DataTable)
+            If table Is Nothing Then Return
+            Dim parts As New List(Of String)
+            If m_Text.Text <> "" Then
+                For Each column As DataGridViewColumn In m_Grid.Columns
+                    If column.Visible AndAlso table.Columns.Contains(column.DataPropertyName) AndAlso Not ExcludeColumns.Contains(column.Name) Then
+                        parts.Add("Convert([" & column.DataPropertyName & "], 'System.String') LIKE '%" & m_Text.Text.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'")
+                    End If
+                Next
+                If parts.Count = 0 Then parts.Add("1 = 0")
+            End If
+            Dim search As String = String.Join(" OR ", parts)
+            Dim advanced As ADGV.AdvancedDataGridView = TryCast(m_Grid, ADGV.AdvancedDataGridView)
+            If advanced IsNot Nothing Then
+                advanced.SearchFilter = search
+                advanced.ApplyFilter()
+            Else
+                table.DefaultView.RowFilter = search
+            End If
+            ShowCount()
+        End Sub
+
+        Private Sub ShowCount()
+            If FilterLabel IsNot Nothing AndAlso m_Grid IsNot Nothing Then
+                FilterLabel.Text = If(m_Grid.Rows.Count = 0, "keine Daten gefunden!", m_Grid.Rows.Count & " Datensätze")
+            End If
+        End Sub
+    End Class
+End Namespace
