@@ -207,6 +207,13 @@ Public Class BerichtMain
                 rowModulname("Enum") = EnumModulname.Schluesselmanagement
                 m_DicModule.Add(rowModulname("Modulname"), rowModulname)
             End If
+            If verfuegbareModule.Contains("Dokumentenmanagement") Then
+                rowModulname = dtModulliste.NewRow
+                rowModulname("Modulname") = "Dokumentenmanagement"
+                rowModulname("ReportPrefix") = "DokManagement"
+                rowModulname("Enum") = EnumModulname.Dokumentenmanagement
+                m_DicModule.Add(rowModulname("Modulname"), rowModulname)
+            End If
 
         Catch ex As Exception
             ' After a failure the dictionary keeps only the modules added before it, and the tree

@@ -244,7 +244,7 @@ Public Class DBLayer
     Public Shared Function GetPersDaten(ByVal ds As TORTERIODataSource) As DataTable
         Try
             Dim Abfrage As String = ""
-            Abfrage &= "select distinct pnr,rtrim(ident) as ident,dstnrzk,rtrim(orgbez) as orgbez" & vbCrLf
+            Abfrage &= "select distinct pnr,rtrim(ident) as ident,dstnrzk,rtrim(orgbez) as orgbez,liegids" & vbCrLf
             Abfrage &= "from t_fms_person order by pnr" & vbCrLf
 
 
@@ -259,7 +259,7 @@ Public Class DBLayer
         Try
             Dim Abfrage As String = ""
             Abfrage &= "select " & vbCrLf
-            Abfrage &= "doc.autoid as Vertragsid,doc.Typ,doc.Bezeichnung,convert(nvarchar,doc.LaufzeitVon,104) as LaufzeitVon,convert(nvarchar,doc.LaufzeitBis,104) as LaufzeitBis,doc.Bemerkung" & vbCrLf
+            Abfrage &= "doc.autoid as Vertragsid,doc.Typ,doc.Bezeichnung,convert(nvarchar,doc.LaufzeitVon,104) as LaufzeitVon,convert(nvarchar,doc.LaufzeitBis,104) as LaufzeitBis,doc.Bemerkung,T_PM_VERTRAG.rkvid" & vbCrLf
             Abfrage &= "from t_pm_doc doc" & vbCrLf
             Abfrage &= "left join t_pm_vertrag on doc.AutoID = T_PM_VERTRAG.VertragsID" & vbCrLf
 

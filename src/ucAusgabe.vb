@@ -51,6 +51,7 @@ Public Class ucAusgabe
     Public Const ProvidedNameReinigung As String = "Reinigungsmanagement"
     Public Const ProvidedNameSchluessel As String = "Schluessel"
     Public Const ProvidedNameAFB As String = "AFBManagement"
+    Public Const ProvidedNameDokumente As String = "Dokumentenmanagement"
 
     Sub New(ByVal ds As TORTERIODataSource, ByVal dr As DataRow)
         ' This call is required by the Windows Form Designer.
@@ -94,8 +95,8 @@ Public Class ucAusgabe
 
             LoadSavedFilter()
 
-            ' tbJahr accepts only 2005 to 2025. A year outside that range throws here, and since
-            ' this is the last step, everything else has already loaded.
+            ' tbJahr accepts the years from 2005 up to the current one.
+            Me.tbJahr.Maximum = Now.Year
             Me.tbJahr.Value = Now.Year
         Catch ex As Exception
             TORTERIO.LogHandler.ShowError(GetType(ucAusgabe), "Fehler beim Laden " & ex.Message, ex)
@@ -446,6 +447,8 @@ Public Class ucAusgabe
                 ElseIf m_EnumModulname = EnumModulname.Schluesselmanagement Then
                     m_secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicy(ProvidedNameSchluessel)
 
+                ElseIf m_EnumModulname = EnumModulname.Dokumentenmanagement Then
+                    m_secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicy(ProvidedNameDokumente)
 
                 End If
 
@@ -529,7 +532,7 @@ Public Class ucAusgabe
                             If Not secPolicy.AllowRead OrElse dr("liegid") = -2 Then toRemove.Add(dr)
 
                         ElseIf m_EnumModulname = EnumModulname.ImmoReports Then
-                            secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend(ProvidedNameImmoReports, dr("RKV_ID"))
+                            secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend(ProvidedNameImmoReports, dr("liegid"))
                             If Not secPolicy.AllowRead Then toRemove.Add(dr)
 
                         ElseIf m_EnumModulname = EnumModulname.Kunstmanagement Then
@@ -708,9 +711,9 @@ Public Class ucAusgabe
             Dim sSpalte As String = Me.dgAusgabe.Columns(e.ColumnIndex).Name
             Select Case sSpalte
                 Case "colGrob"
-                    SetComboBestand(e, "colFlaeche", 1, "rkv_id")
-                Case "ColDetail"
-                    SetComboBestand(e, "colFlaeche", 1, "rkv_id")
+                    SetComboBestand(e, "colGrob", 1, "rkv_id")
+                Case "colDetail"
+                    SetComboBestand(e, "colDetail", 2, "rkv_id")
                 Case "colFlaeche"
                     SetComboBestand(e, "colFlaeche", 3, "rkv_id")
                 Case "colKosten"
@@ -731,6 +734,8 @@ Public Class ucAusgabe
                         SetComboBestand(e, "colDetail", 2, "liegid")
                         SetComboBestand(e, "colFlaeche", 3, "liegid")
                         SetComboBestand(e, "colKosten", 4, "rkv_id")
+                    ElseIf m_EnumModulname = EnumModulname.Kostenmanagement Then
+                        SetComboBestand(e, "colKosten", 4, "liegid")
                     ElseIf m_EnumModulname = EnumModulname.Parkplatzmanagement Then
                         SetComboBestand(e, "colPMVersion", 6, "liegid")
                     ElseIf m_EnumModulname = EnumModulname.Reinigungsmanagement Then
