@@ -14,7 +14,7 @@ Public Module Program
             MessageBox.Show("Anmeldung fehlgeschlagen: " & ConfigurationManager.AppSettings("Login"))
             Return
         End If
-        Dim host As New Form With {.Text = "TORTERIO - Berichtsmanagement", .Width = 1300, .Height = 700}
+        Dim host As New Form With {.Text = "TORTERIO - Berichtsmanagement", .Width = 1300, .Height = 700, .WindowState = FormWindowState.Maximized}
         host.Controls.Add(New GarlaRen.BerichtMain With {.Dock = DockStyle.Fill})
         Application.Run(host)
     End Sub

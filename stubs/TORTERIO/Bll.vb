@@ -9,7 +9,7 @@ Namespace TORTERIO.BLL
 
     Public Class FMCommon
         Public Shared Sub AddCheckboxColumnToDG(ByVal dg As DataGridView, ByVal name As String, ByVal header As String, ByVal dataPropertyName As String, ByVal width As Integer, ByVal sizeMode As DataGridViewAutoSizeColumnsMode, ByVal [readOnly] As Boolean, ByVal visible As Boolean, ByVal threeState As Boolean)
-            Dim col As New DataGridViewCheckBoxColumn With {.ThreeState = threeState}
+            Dim col As New DataGridViewCheckBoxColumn With {.ThreeState = threeState, .CellTemplate = New TickCell}
             Setup(dg, col, name, header, dataPropertyName, 100, width, sizeMode, [readOnly], visible)
         End Sub
 
@@ -74,6 +74,17 @@ Namespace TORTERIO.BLL
         Public Shared Function GetIdentFromPNR(ByVal ds As TORTERIODataSource, ByVal pnr As String) As String
             Dim dt As DataTable = ds.Query("select rtrim(ident) from t_fms_person where pnr = @p0", pnr)
             Return If(dt.Rows.Count = 0, "", dt.Rows(0)(0).ToString)
+        End Function
+    End Class
+
+    ''' <summary>A tick cell that shows the texts "True"/"False" of an untyped column as ticks.</summary>
+    Friend Class TickCell
+        Inherits DataGridViewCheckBoxCell
+        Protected Overrides Function GetValue(ByVal rowIndex As Integer) As Object
+            Dim value As Object = MyBase.GetValue(rowIndex)
+            Dim tick As Boolean
+            If TypeOf value Is String AndAlso Boolean.TryParse(CStr(value), tick) Then Return tick
+            Return value
         End Function
     End Class
 
