@@ -558,7 +558,7 @@ Public Class UpdateReportDatasetAlleModule
                 For Each key As String In allRkvList
                     ' missingList holds the objects of a LIEGID that have no row of their own in
                     ' the data.
-                    If Not generalRkvList.Contains(key) Then missingList.Add(key)
+                    If Not generalRkvList.Contains(key) AndAlso Not missingList.Contains(key) Then missingList.Add(key)
                 Next
                 ' Import vorbereiten
                 Dim newTable As New DataTable

@@ -100,7 +100,7 @@ Namespace TORTERIO.BLL
         End Function
 
         Public Shared Function GetZuweisungenPers(ByVal ds As TORTERIODataSource, ByVal pnrs As List(Of String)) As DataTable
-            Return ds.Query("select pnr, cast(null as text) as ident, modulname as ""Modulname"", rkv_id from t_stub_zuweisung_pers where pnr = any(@p0) order by pnr, modulname", pnrs.ToArray())
+            Return ds.Query("select pnr, cast(null as text) as ident, modulname as ""Modulname"", rkv_id from t_stub_zuweisung_pers where pnr = any(@p0) order by pnr, modulname", CObj(pnrs.ToArray()))
         End Function
     End Class
 
