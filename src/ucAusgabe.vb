@@ -711,11 +711,11 @@ Public Class ucAusgabe
             Dim sSpalte As String = Me.dgAusgabe.Columns(e.ColumnIndex).Name
             Select Case sSpalte
                 Case "colGrob"
-                    SetComboBestand(e, "colGrob", 1, "rkv_id")
+                    SetComboBestand(e, "colGrob", 1, "liegid")
                 Case "colDetail"
                     SetComboBestand(e, "colDetail", 2, "rkv_id")
                 Case "colFlaeche"
-                    SetComboBestand(e, "colFlaeche", 3, "rkv_id")
+                    SetComboBestand(e, "colFlaeche", 3, "liegid")
                 Case "colKosten"
                     SetComboBestand(e, "colKosten", 4, "rkv_id")
                 Case "colPMVersion"
@@ -1226,7 +1226,8 @@ Public Class ucAusgabe
     Private Sub cmnuUmkehr_Click(sender As Object, e As EventArgs) Handles cmnuUmkehr.Click
         Try
             For Each row As DataGridViewRow In dgAusgabe.Rows
-                row.Cells("colCHK").Value = Not row.Cells("colCHK").Value
+                ' An untouched row holds DBNull, a ticked one True or the text "True".
+                row.Cells("colCHK").Value = Convert.ToString(row.Cells("colCHK").Value) <> "True"
             Next
         Catch ex As Exception
             TORTERIO.LogHandler.ShowError(GetType(ucAusgabe), "Fehler " & vbNewLine & ex.Message, ex)

@@ -84,6 +84,11 @@ Public Module Harness
         Return grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) Convert.ToString(r.Cells(name).Value)).ToList()
     End Function
 
+    ''' <summary>The grid's rows as the values of one field of their data rows (shown or not).</summary>
+    Public Function Field(ByVal grid As DataGridView, ByVal name As String) As List(Of String)
+        Return grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) Convert.ToString(CType(r.DataBoundItem, DataRowView)(name))).ToList()
+    End Function
+
     Public Function RowOf(ByVal grid As DataGridView, ByVal columnName As String, ByVal value As String) As Integer
         Return Column(grid, columnName).IndexOf(value)
     End Function
