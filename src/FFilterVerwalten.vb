@@ -90,7 +90,7 @@ Public Class FFilterVerwalten
 
                 ' Makes the new name the Original value, so a later rename finds the settings
                 ' under it.
-                m_dt.AcceptChanges()
+                e.Row.AcceptChanges()
             Catch ex As Exception
 
             End Try

@@ -68,6 +68,8 @@ Public Class FVorlageAdd
 
   Private Sub Speichern()
     Try
+      ' Ends the pending edit of the grid's current row, so a rename typed there is Modified too.
+      dgVorlagen.BindingContext(m_dt).EndCurrentEdit()
       For Each dr As DataRow In m_dt.Rows
         ' Only edited rows are written; inserts and deletes go straight to DBLayer elsewhere.
         If dr.RowState = DataRowState.Modified Then

@@ -114,6 +114,8 @@ Public Class FVorlagenVerwalten
     End Sub
     Private Sub Speichern()
         Try
+            ' Ends the pending edit of the grid's current row, so its tick is Modified too.
+            dgAusgabe.BindingContext(m_dt).EndCurrentEdit()
             Dim rkvIDs As String = ""
             ' Only rows in the Modified state are collected. Ticked rows 12 and 15 give "12;15;".
             For Each row As DataRow In m_dt.Rows
