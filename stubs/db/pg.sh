@@ -5,7 +5,7 @@
 set -e
 PGBIN=$(ls -d /usr/lib/postgresql/*/bin | sort -V | tail -1)
 PGDATA=${PGDATA:-/var/tmp/garlaren-pg}
-PGPORT=${PGPORT:-5432}
+PGPORT=${PGPORT:-5439}
 DIR=$(cd "$(dirname "$0")" && pwd)
 as_pg() { if [ "$(id -u)" = 0 ]; then su postgres -s /bin/bash -c "$*"; else bash -c "$*"; fi; }
 if [ ! -s "$PGDATA/PG_VERSION" ]; then
