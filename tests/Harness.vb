@@ -49,6 +49,11 @@ Public Module Harness
             String.Format("insert into ixxtab values (9, 10, {0})", id))
     End Sub
 
+    ''' <summary>Properties with these liegids, each named "W" and its liegid.</summary>
+    Public Sub Lieg(ParamArray ids() As String)
+        Sql(ids.Select(Function(id) "insert into t_liegenschaft (liegid, wirtschaftskoerper) values ('" & id & "', 'W" & id & "')").ToArray())
+    End Sub
+
     ''' <summary>The plug-in in a host window, as the example shows it.</summary>
     Public Function OpenPlugIn() As GarlaRen.BerichtMain
         Dim host As New Form With {.Width = 1300, .Height = 700}

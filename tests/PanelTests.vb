@@ -7,10 +7,6 @@ Public Class PanelTests
         Reset()
     End Sub
 
-    Private Sub Lieg(ParamArray ids() As String)
-        Sql(ids.Select(Function(id) "insert into t_liegenschaft (liegid, wirtschaftskoerper) values ('" & id & "', 'W" & id & "')").ToArray())
-    End Sub
-
     ''' <summary>Per version column of the row with that rkv_id: "its list=its chosen entry", "" while it has no list.</summary>
     Private Function Lists(ByVal grid As DataGridView, ByVal rkvId As String, ByVal columns() As String) As String()
         Dim row As DataGridViewRow = grid.Rows(Field(grid, "rkv_id").IndexOf(rkvId))

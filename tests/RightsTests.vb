@@ -24,10 +24,6 @@ Public Class RightsTests
         Return Field(Find(Of DataGridView)(main, "dgAusgabe"), fieldName).OrderBy(Function(s) s).ToArray()
     End Function
 
-    Private Sub Lieg(ParamArray ids() As String)
-        Sql(ids.Select(Function(id) "insert into t_liegenschaft (liegid, wirtschaftskoerper) values ('" & id & "', 'W" & id & "')").ToArray())
-    End Sub
-
     <Fact>
     Public Sub KeyRightsDecideAboveGroupLevel100()
         Lieg("100001", "100002", "200001")
