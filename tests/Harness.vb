@@ -109,6 +109,22 @@ Public Module Harness
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Types the text into the cell's editing control (a combo: picks the entry shown so) and ends the cell's edit (the row's edit stays open, as after typing).</summary>
+    Public Sub EditCell(ByVal grid As DataGridView, ByVal row As Integer, ByVal columnName As String, ByVal text As String)
+        grid.CurrentCell = grid.Rows(row).Cells(columnName)
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = text
+        grid.EndEdit()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>A double-click on the middle of the column's header, through the grid's own mouse handling.</summary>
+    Public Sub DoubleClickHeader(ByVal grid As DataGridView, ByVal columnName As String)
+        Dim header As Drawing.Rectangle = grid.GetCellDisplayRectangle(grid.Columns(columnName).Index, -1, False)
+        Raise(grid, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, header.X + header.Width \ 2, header.Y + header.Height \ 2, 0))
+        Application.DoEvents()
+    End Sub
+
     Public Sub Tick(ByVal grid As DataGridView, ByVal columnName As String, ParamArray values() As String)
         For Each value As String In values
             ClickCell(grid, RowOf(grid, columnName, value), "colCHK")

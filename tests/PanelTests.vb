@@ -7,14 +7,14 @@ Public Class PanelTests
         Reset()
     End Sub
 
-    ''' <summary>Per version column of the row with that rkv_id: "its list=its chosen entry", "" while it has no list.</summary>
+    ''' <summary>Per version column of the row with that rkv_id: "its list=the entry it shows", "" while it has no list.</summary>
     Private Function Lists(ByVal grid As DataGridView, ByVal rkvId As String, ByVal columns() As String) As String()
         Dim row As DataGridViewRow = grid.Rows(Field(grid, "rkv_id").IndexOf(rkvId))
         Return columns.Select(Function(c)
                                   Dim cell As DataGridViewComboBoxCell = CType(row.Cells(c), DataGridViewComboBoxCell)
                                   Dim dt As DataTable = TryCast(cell.DataSource, DataTable)
                                   If dt Is Nothing Then Return ""
-                                  Return String.Join(",", dt.Rows.Cast(Of DataRow).Select(Function(r) r("Name"))) & "=" & String.Join(",", dt.Select("ID = '" & Convert.ToString(cell.Value) & "'").Select(Function(r) r("Name")))
+                                  Return String.Join(",", dt.Rows.Cast(Of DataRow).Select(Function(r) r("Name"))) & "=" & Convert.ToString(cell.FormattedValue)
                               End Function).ToArray()
     End Function
 

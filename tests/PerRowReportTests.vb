@@ -36,12 +36,13 @@ Public Class PerRowReportTests
     Public Sub BelegungOpensOneReportPerRowWithItsBestandVersions()
         Login(100, "Belegungsmanagement")
         Props(1, 2, 3)
-        Assert.Empty(Run("Belegungsmanagement", "Belegungsübersicht", "colLiegID", {"100001", "100003"}))
+        Assert.Empty(Run("Belegungsmanagement", "Belegungsübersicht", "colLiegID", {"100001", "100003"},
+                         Sub(grid) EditCell(grid, RowOf(grid, "colLiegID", "100003"), "colGrob", "Planung")))
 
         ' The module's rows come without an order, so the windows are compared sorted.
         Assert.Equal({"100001|100001|100001", "100003|100003|100003"}, Shown("liegid", True))
-        Assert.Equal({"Bestand 100001/1|Bestand 100001/2|Bestand 100001/3", "Bestand 100003/1|Bestand 100003/2|Bestand 100003/3"}, Shown("versionstext", True))
-        Assert.Equal({"2|2|2", "2|2|2"}, Shown("grobversion"))
+        Assert.Equal({"Bestand 100001/1|Bestand 100001/2|Bestand 100001/3", "Planung|Bestand 100003/2|Bestand 100003/3"}, Shown("versionstext", True))
+        Assert.Equal({"1|1|1", "2|2|2"}, Shown("grobversion", True))
         Assert.All(ReportWindows(), Sub(r) Assert.Equal("Belegungsübersicht", r.Text))
     End Sub
 
@@ -52,12 +53,14 @@ Public Class PerRowReportTests
         Sql("insert into t_flnorm (flnorm_id, flnorm_text) values (1, 'DIN 277'), (2, 'ÖNORM B 1800')")
         Assert.Empty(Run("Flächenmanagement", "Flächenübersicht", "ColRKVID", {"100001", "100002"},
                          Sub(grid)
-                             grid.Rows(0).Cells("colNorm").Value = "1"
-                             grid.Rows(1).Cells("colNorm").Value = "2"
+                             EditCell(grid, 0, "colNorm", "DIN 277")
+                             EditCell(grid, 1, "colNorm", "ÖNORM B 1800")
+                             EditCell(grid, 1, "colFlaeche", "Planung")
                          End Sub))
 
         Assert.Equal({"100001", "100002"}, Shown("liegid"))
-        Assert.Equal({"Bestand 100001/3", "Bestand 100002/3"}, Shown("flaechenversionstext"))
+        Assert.Equal({"1", "2"}, ReportWindows().Select(Function(r) r.SQLParameters("@flnormid")).ToArray())
+        Assert.Equal({"Bestand 100001/3", "Planung"}, Shown("flaechenversionstext"))
         Assert.Equal({"Bestand 100001/1", "Bestand 100002/1"}, Shown("grobversion"))
         Assert.Equal({"Bestand 100001/2", "Bestand 100002/2"}, Shown("detailversion"))
         Assert.Equal({"Bestand 100001/4", "Bestand 100002/4"}, Shown("kostenversion"))

@@ -7,7 +7,7 @@ Public Class TemplateFilterTests
 
     ''' <summary>Properties L1..L3 (objekttyp A..C, so every list is in that order), templates (autoid = position), the Liegenschaft panel open.</summary>
     Private Function OpenPanel(ByRef main As GarlaRen.BerichtMain, ParamArray templates() As String) As DataGridView
-        Login(100, "Liegenschaftsmanagement")
+        Login(100, "Liegenschaftsmanagement", "Dokumentenmanagement")
         ReportFiles("LIEG_Liste.rdlc")
         Sql("insert into t_liegenschaft (liegid, wirtschaftskoerper, objekttyp) values ('L1', 'Haus 1', 'A'), ('L2', 'Haus 2', 'B'), ('L3', 'Haus 3', 'C')")
         For Each name As String In templates
@@ -114,15 +114,6 @@ Public Class TemplateFilterTests
         Assert.Equal("L2;L3", TickedIds(panel))
     End Sub
 
-    ''' <summary>Types the text into the cell and ends the cell's edit (the row's edit stays open, as after typing).</summary>
-    Private Sub EditCell(ByVal grid As DataGridView, ByVal row As Integer, ByVal columnName As String, ByVal text As String)
-        grid.CurrentCell = grid.Rows(row).Cells(columnName)
-        grid.BeginEdit(True)
-        grid.EditingControl.Text = text
-        grid.EndEdit()
-        Application.DoEvents()
-    End Sub
-
     <Fact>
     Public Sub TemplatesListAddsRenamesAndDeletes()
         Dim main As GarlaRen.BerichtMain = Nothing
@@ -178,10 +169,11 @@ Public Class TemplateFilterTests
         Dim grid As DataGridView = OpenPanel(main)
         SavedFilters({"Fremd", 2, "objekttyp", "A"})
         Dim combo As ComboBox = Find(Of ComboBox)(main, "cmbFilter")
-        Dim header As New DataGridViewCellMouseEventArgs(grid.Columns("colObjekttyp").Index, -1, 1, 1, New MouseEventArgs(MouseButtons.Left, 2, 1, 1, 0))
+        Dim count As Label = Find(Of Label)(main, "lblFilterCount")
         grid.CurrentCell = grid.Rows(RowOf(grid, "colObjekttyp", "B")).Cells("colObjekttyp")
-        Raise(grid, "OnColumnHeaderMouseDoubleClick", header)
+        DoubleClickHeader(grid, "colObjekttyp")
         Assert.Equal({"B"}, Column(grid, "colObjekttyp"))
+        Assert.Equal("1 Datensätze", count.Text)
 
         For Each refused As String In {"", "Bitte wählen..."}
             combo.Text = refused
@@ -192,11 +184,21 @@ Public Class TemplateFilterTests
         Assert.Equal("Nur B:1:objekttyp=B Fremd:2:objekttyp=A", Stored())
         Assert.Equal("Bitte wählen...;Nur B", Items(combo))
 
-        Raise(grid, "OnColumnHeaderMouseDoubleClick", header)
+        DoubleClickHeader(grid, "colObjekttyp")
         Choose(combo, "Bitte wählen...")
         Assert.Equal({"A", "B", "C"}, Column(grid, "colObjekttyp"))
+        Assert.Equal("3 Datensätze", count.Text)
         Choose(combo, "Nur B")
         Assert.Equal({"B"}, Column(grid, "colObjekttyp"))
+        Assert.Equal("1 Datensätze", count.Text)
+
+        ' Another module's rows and then these again come without the filter, so saving stores none.
+        OpenReport(main, "Dokumentenmanagement", "Zeitraum des Dokumentenuploads")
+        OpenReport(main, "Liegenschaftsmanagement", "Liste")
+        Assert.Equal({"A", "B", "C"}, Column(grid, "colObjekttyp"))
+        combo.Text = "Leer"
+        Click(main, "cmdSaveFilter")
+        Assert.Equal("Nur B:1:objekttyp=B Fremd:2:objekttyp=A", Stored())
     End Sub
 
     <Fact>

@@ -22,7 +22,7 @@ Namespace TORTERIO.BLL
         End Sub
 
         Public Shared Sub AddCmbBoxColumnToDG(ByVal dg As DataGridView, ByVal name As String, ByVal header As String, ByVal dataPropertyName As String, ByVal width As Integer, ByVal dataSource As Object, ByVal displayMember As String, ByVal valueMember As String, ByVal sizeMode As DataGridViewAutoSizeColumnsMode, ByVal [readOnly] As Boolean, ByVal visible As Boolean, ByVal format As String, ByVal alignment As DataGridViewContentAlignment)
-            Dim col As New DataGridViewComboBoxColumn
+            Dim col As New DataGridViewComboBoxColumn With {.CellTemplate = New ComboCell}
             If dataSource IsNot Nothing Then
                 col.DisplayMember = displayMember
                 col.ValueMember = valueMember
@@ -86,6 +86,42 @@ Namespace TORTERIO.BLL
             If TypeOf value Is String AndAlso Boolean.TryParse(CStr(value), tick) Then Return tick
             Return value
         End Function
+    End Class
+
+    ''' <summary>
+    ''' A combo cell that shows the entry of its value and stores the value of a picked entry, through
+    ''' the cell's list (else the column's) and its DisplayMember and ValueMember; Mono's own cell shows
+    ''' the value and stores the shown text.
+    ''' </summary>
+    Friend Class ComboCell
+        Inherits DataGridViewComboBoxCell
+
+        ''' <summary>For a value its shown text (toDisplay), for a shown text its value; Nothing when no entry holds it.</summary>
+        Private Function Lookup(ByVal text As Object, ByVal toDisplay As Boolean) As Object
+            Dim column As DataGridViewComboBoxColumn = TryCast(OwningColumn, DataGridViewComboBoxColumn)
+            Dim own As Boolean = DataSource IsNot Nothing OrElse column Is Nothing
+            Dim list As DataTable = TryCast(If(own, DataSource, column.DataSource), DataTable)
+            If list Is Nothing Then Return Nothing
+            Dim valueName As String = If(own, ValueMember, column.ValueMember)
+            Dim displayName As String = If(own, DisplayMember, column.DisplayMember)
+            Dim row As DataRow = list.Rows.Cast(Of DataRow).FirstOrDefault(Function(r) Convert.ToString(r(If(toDisplay, valueName, displayName))) = Convert.ToString(text))
+            Return row?(If(toDisplay, displayName, valueName))
+        End Function
+
+        Protected Overrides Function GetFormattedValue(ByVal value As Object, ByVal rowIndex As Integer, ByRef cellStyle As DataGridViewCellStyle, ByVal valueTypeConverter As ComponentModel.TypeConverter, ByVal formattedValueTypeConverter As ComponentModel.TypeConverter, ByVal context As DataGridViewDataErrorContexts) As Object
+            Return If(Lookup(value, True), MyBase.GetFormattedValue(value, rowIndex, cellStyle, valueTypeConverter, formattedValueTypeConverter, context))
+        End Function
+
+        Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As ComponentModel.TypeConverter, ByVal valueTypeConverter As ComponentModel.TypeConverter) As Object
+            Return If(Lookup(formattedValue, False), MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter))
+        End Function
+
+        ''' <summary>The editing list opens on the cell's entry (Mono's opens on the first).</summary>
+        Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
+            MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+            Dim combo As ComboBox = CType(DataGridView.EditingControl, ComboBox)
+            combo.SelectedIndex = combo.FindStringExact(Convert.ToString(initialFormattedValue))
+        End Sub
     End Class
 
     Public Class FMPerson

@@ -55,16 +55,25 @@ Namespace TORTERIO.ADGV
             ApplyFilter()
         End Sub
 
-        Protected Overrides Sub OnColumnHeaderMouseDoubleClick(ByVal e As DataGridViewCellMouseEventArgs)
-            MyBase.OnColumnHeaderMouseDoubleClick(e)
-            Dim column As String = Columns(e.ColumnIndex).DataPropertyName
+        ''' <summary>The grid's own double-click (Mono's grid raises no header double-click): on a header it sets or lifts that column's filter.</summary>
+        Protected Overrides Sub OnMouseDoubleClick(ByVal e As MouseEventArgs)
+            MyBase.OnMouseDoubleClick(e)
+            Dim hit As HitTestInfo = HitTest(e.X, e.Y)
+            If hit.Type <> DataGridViewHitTestType.ColumnHeader Then Return
+            Dim column As String = Columns(hit.ColumnIndex).DataPropertyName
             If column = "" Then Return
             If m_Filter.ContainsKey(column) Then
                 m_Filter.Remove(column)
             ElseIf CurrentRow IsNot Nothing Then
-                m_Filter(column) = Convert.ToString(CurrentRow.Cells(e.ColumnIndex).Value)
+                m_Filter(column) = Convert.ToString(CurrentRow.Cells(hit.ColumnIndex).Value)
             End If
             ApplyFilter()
+        End Sub
+
+        ''' <summary>A new data source starts without a column filter.</summary>
+        Protected Overrides Sub OnDataSourceChanged(ByVal e As EventArgs)
+            m_Filter.Clear()
+            MyBase.OnDataSourceChanged(e)
         End Sub
 
         Friend Sub ApplyFilter()
@@ -76,6 +85,8 @@ Namespace TORTERIO.ADGV
             Next
             If SearchFilter <> "" Then parts.Add(SearchFilter)
             table.DefaultView.RowFilter = String.Join(" AND ", parts.Select(Function(p) "(" & p & ")"))
+            ' Mono's grid reports no binding change for a new row filter; the search box counts the rows on this.
+            OnDataBindingComplete(New DataGridViewBindingCompleteEventArgs(ComponentModel.ListChangedType.Reset))
         End Sub
     End Class
 End Namespace
@@ -145,8 +156,8 @@ Namespace TORTERIO
                 advanced.ApplyFilter()
             Else
                 table.DefaultView.RowFilter = search
+                ShowCount()
             End If
-            ShowCount()
         End Sub
 
         Private Sub ShowCount()
