@@ -71,6 +71,7 @@ Public Class ucAusgabe
     Private Sub LoadBerichtsvorlagen()
         Try
             Dim dt As DataTable = DBLayer.GetBerichtsvorlagen(m_ds)
+            InsertLeerzeileToDatatable(dt, "autoid", "vorlagenname", "Bitte Wählen")
 
             ' The members are set before DataSource, so the first selection event already sees
             ' autoid values.
@@ -1240,8 +1241,8 @@ Public Class ucAusgabe
             Form.StartPosition = FormStartPosition.CenterParent
             Form.Icon = Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
             Form.ShowDialog()
-            ' Reloading rebinds the combo. Its selection event then reapplies the ticks of the
-            ' selected template to the current rows.
+            ' Reloading rebinds the combo. It selects the "-1" entry again, so the current ticks
+            ' stay.
             LoadBerichtsvorlagen()
         Catch ex As Exception
             TORTERIO.LogHandler.ShowError(GetType(ucAusgabe), " " & vbNewLine & ex.Message, ex)

@@ -133,7 +133,7 @@ Public Class ReportRunTests
 
     <Fact>
     Public Sub DokumenteZeitraumRunsForTheChosenPeriodWithoutASelection()
-        Sql("insert into ixdoc (path, name, ext, cruid, crdat) values ('p', 'a', 'pdf', 1, '2023-12-31 18:00'), ('p', 'b', 'pdf', 1, '2024-01-02 09:00'), ('p', 'c', 'pdf', 1, '2024-06-29 18:00'), ('p', 'd', 'pdf', 1, '2024-07-01 09:00')",
+        Sql("insert into ixdoc (path, name, ext, cruid, crdat) values ('p', 'a', 'pdf', 1, '2023-12-31 18:00'), ('p', 'b', 'pdf', 1, '2024-01-01 08:00'), ('p', 'c', 'pdf', 1, '2024-06-30 18:00'), ('p', 'd', 'pdf', 1, '2024-07-01 09:00')",
             "insert into t_doc_ext (docid, bezeichnung) values (1, 'A'), (2, 'B'), (3, 'C'), (4, 'D')")
         Open("Dokumentenmanagement", "Dokumentenmanagement", "Zeitraum des Dokumentenuploads")
         Find(Of DateTimePicker)(m_Main, "dtpVon").Value = New Date(2024, 1, 1, 12, 0, 0)

@@ -60,17 +60,19 @@ Public Class TemplateFilterTests
     <Fact>
     Public Sub ChoosingATemplateTicksExactlyItsRows()
         Dim main As GarlaRen.BerichtMain = Nothing
-        Dim grid As DataGridView = OpenPanel(main, "A leer", "B", "C")
-        Sql("insert into t_fm_berichte_zuw (vorlagenrefid, rkvids) values (2, 'L1;L3'), (3, 'L2')")
+        Sql("insert into t_fm_berichte_zuw (vorlagenrefid, rkvids) values (1, 'L1;L3'), (2, 'L2')")
+        Dim grid As DataGridView = OpenPanel(main, "A", "B")
         Dim combo As ComboBox = Find(Of ComboBox)(main, "cbBerichtsvorlage")
 
-        Assert.Equal("", TickedIds(grid)) ' the first template is selected on opening; it has no assignment
+        ' The panel opens on the entry that uses no template; choosing it keeps the ticks.
+        Assert.Equal("Bitte Wählen", combo.Text)
+        Assert.Equal("", TickedIds(grid))
         Tick(grid, "colObjekttyp", "A")
-        Choose(combo, "C")
-        Assert.Equal("L2", TickedIds(grid))
-        Choose(combo, "A leer")
-        Assert.Equal("L2", TickedIds(grid))
         Choose(combo, "B")
+        Assert.Equal("L2", TickedIds(grid))
+        Choose(combo, "Bitte Wählen")
+        Assert.Equal("L2", TickedIds(grid))
+        Choose(combo, "A")
         Assert.Equal("L1;L3", TickedIds(grid))
     End Sub
 
@@ -111,6 +113,7 @@ Public Class TemplateFilterTests
         Assert.Empty(errors)
         Assert.Equal({"L1;L2;L3", "Speichern erfolgreich", "1|L1;L2;L3", "", "Speichern erfolgreich", "1|L1;L3",
                       "L1;L3", "Speichern erfolgreich", "1|L2;L3"}, seen)
+        Choose(Find(Of ComboBox)(main, "cbBerichtsvorlage"), "A")
         Assert.Equal("L2;L3", TickedIds(panel))
     End Sub
 
@@ -148,7 +151,7 @@ Public Class TemplateFilterTests
         Assert.Equal({"Alt;Knopf;Taste;Weg", "Speichern erfolgreich",
                       "Wollen Sie die Vorlage wirklich löschen?", "Bestand;Knopf;Taste;Weg", "Wollen Sie die Vorlage wirklich löschen?", "Bestand;Knopf;Taste",
                       "Berichtsvorlagen verwalten", "Bitte Wählen;Bestand;Knopf;Taste"}, seen)
-        Assert.Equal("Bestand;Knopf;Taste", Items(Find(Of ComboBox)(main, "cbBerichtsvorlage")))
+        Assert.Equal("Bitte Wählen;Bestand;Knopf;Taste", Items(Find(Of ComboBox)(main, "cbBerichtsvorlage")))
         Assert.Equal("1|L1", Assignments())
     End Sub
 
