@@ -118,10 +118,10 @@ Public Module Harness
         Application.DoEvents()
     End Sub
 
-    ''' <summary>A double-click on the middle of the column's header, through the grid's own mouse handling.</summary>
-    Public Sub DoubleClickHeader(ByVal grid As DataGridView, ByVal columnName As String)
+    ''' <summary>A click (clicks = 2: a double-click) on the middle of the column's header, through the grid's own mouse handling.</summary>
+    Public Sub ClickHeader(ByVal grid As DataGridView, ByVal columnName As String, Optional ByVal clicks As Integer = 1)
         Dim header As Drawing.Rectangle = grid.GetCellDisplayRectangle(grid.Columns(columnName).Index, -1, False)
-        Raise(grid, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, header.X + header.Width \ 2, header.Y + header.Height \ 2, 0))
+        Raise(grid, If(clicks = 2, "OnMouseDoubleClick", "OnMouseClick"), New MouseEventArgs(MouseButtons.Left, clicks, header.X + header.Width \ 2, header.Y + header.Height \ 2, 0))
         Application.DoEvents()
     End Sub
 

@@ -75,12 +75,16 @@ Public Class PerRowReportTests
         Sql("insert into t_flnorm (flnorm_id, flnorm_text) values (1, 'DIN 277')")
         Dim messages As List(Of String) = Run("Flächenmanagement", "Flächenübersicht", "ColRKVID", Lieg,
                                               Sub(grid)
+                                                  ' Two clicks on the header sort the rows by Liegenschaft, descending.
+                                                  ClickHeader(grid, "ColLiegenschaft")
+                                                  ClickHeader(grid, "ColLiegenschaft")
+                                                  Assert.Equal({"Gamma", "Beta", "Alpha"}, Column(grid, "ColLiegenschaft"))
                                                   grid.Rows(0).Cells("colNorm").Value = "1"
                                                   grid.Rows(2).Cells("colNorm").Value = "1"
                                               End Sub)
 
         Assert.Equal({"Bitte wählen sie bei den ausgewählten Liegenschaften eine Norm aus!"}, messages)
-        Assert.Equal({"100001"}, Shown("liegid"))
+        Assert.Equal({"100003"}, Shown("liegid"))
     End Sub
 
     <Fact>

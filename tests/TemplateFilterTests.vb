@@ -174,7 +174,7 @@ Public Class TemplateFilterTests
         Dim combo As ComboBox = Find(Of ComboBox)(main, "cmbFilter")
         Dim count As Label = Find(Of Label)(main, "lblFilterCount")
         grid.CurrentCell = grid.Rows(RowOf(grid, "colObjekttyp", "B")).Cells("colObjekttyp")
-        DoubleClickHeader(grid, "colObjekttyp")
+        ClickHeader(grid, "colObjekttyp", 2)
         Assert.Equal({"B"}, Column(grid, "colObjekttyp"))
         Assert.Equal("1 Datensätze", count.Text)
 
@@ -187,7 +187,7 @@ Public Class TemplateFilterTests
         Assert.Equal("Nur B:1:objekttyp=B Fremd:2:objekttyp=A", Stored())
         Assert.Equal("Bitte wählen...;Nur B", Items(combo))
 
-        DoubleClickHeader(grid, "colObjekttyp")
+        ClickHeader(grid, "colObjekttyp", 2)
         Choose(combo, "Bitte wählen...")
         Assert.Equal({"A", "B", "C"}, Column(grid, "colObjekttyp"))
         Assert.Equal("3 Datensätze", count.Text)

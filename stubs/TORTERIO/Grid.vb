@@ -70,6 +70,14 @@ Namespace TORTERIO.ADGV
             ApplyFilter()
         End Sub
 
+        ''' <summary>Mono's grid sorts by the exact spelling of DataPropertyName: the column takes its table's spelling first.</summary>
+        Protected Overrides Sub OnColumnHeaderMouseClick(ByVal e As DataGridViewCellMouseEventArgs)
+            Dim table As DataTable = TryCast(DataSource, DataTable)
+            Dim column As DataGridViewColumn = Columns(e.ColumnIndex)
+            If table IsNot Nothing AndAlso table.Columns.Contains(column.DataPropertyName) Then column.DataPropertyName = table.Columns(column.DataPropertyName).ColumnName
+            MyBase.OnColumnHeaderMouseClick(e)
+        End Sub
+
         ''' <summary>A new data source starts without a column filter.</summary>
         Protected Overrides Sub OnDataSourceChanged(ByVal e As EventArgs)
             m_Filter.Clear()
