@@ -533,7 +533,8 @@ Public Class UpdateReportDatasetAlleModule
                 For Each row As DataRow In originalTable.Rows
                     If row("rkvid").ToString.Contains("-000") Then
                         ' allgemeine rkv in Liste aufnehmen für spätere ergänzung
-                        generalRKV.Add(row("rkvid").ToString.Substring(0, 6) & "-" & row("kategorie").ToString & "-" & row("beschreibung").ToString, row)
+                        ' Of several general rows with the same key, the last one is kept.
+                        generalRKV(row("rkvid").ToString.Substring(0, 6) & "-" & row("kategorie").ToString & "-" & row("beschreibung").ToString) = row
                     End If
                     ' Collects every rkvid present, general or not, so that objects already listed
                     ' can be recognised.
@@ -550,7 +551,8 @@ Public Class UpdateReportDatasetAlleModule
                     For Each rz As DataRow In tObjekte.Rows
                         ' Entries take the form LIEGID-objid so that they compare directly with
                         ' rkvid values.
-                        allRkvList.Add(rz("liegid") & "-" & rz("objid"))
+                        ' A LIEGID with general rows in several categories lists its objects once.
+                        If Not allRkvList.Contains(rz("liegid") & "-" & rz("objid")) Then allRkvList.Add(rz("liegid") & "-" & rz("objid"))
                     Next
                 Next
                 ' suchen der gesuchten Kombinationen
@@ -558,7 +560,7 @@ Public Class UpdateReportDatasetAlleModule
                 For Each key As String In allRkvList
                     ' missingList holds the objects of a LIEGID that have no row of their own in
                     ' the data.
-                    If Not generalRkvList.Contains(key) AndAlso Not missingList.Contains(key) Then missingList.Add(key)
+                    If Not generalRkvList.Contains(key) Then missingList.Add(key)
                 Next
                 ' Import vorbereiten
                 Dim newTable As New DataTable
@@ -580,14 +582,11 @@ Public Class UpdateReportDatasetAlleModule
                             For Each key As String In missingList
                                 If row("rkvid").ToString.Substring(0, 6) = key.ToString.Substring(0, 6) Then
                                     newRow = newTable.NewRow
-                                    ' generalRKV holds the rows of e.Data themselves, not copies,
-                                    ' so setting rkvid here also changes that row in e.Data.
-                                    ' ImportRow copies the values as they stand at that moment, so
-                                    ' each import gets the key written just before it, and the
-                                    ' source row keeps the last key written.
-                                    newRow = generalRKV.Item(row("rkvid").ToString.Substring(0, 6) & "-" & row("kategorie") & "-" & row("beschreibung").ToString)
+                                    ' generalRKV holds the rows of e.Data themselves, so the new row
+                                    ' takes a copy of their values and e.Data keeps its keys.
+                                    newRow.ItemArray = generalRKV.Item(row("rkvid").ToString.Substring(0, 6) & "-" & row("kategorie") & "-" & row("beschreibung").ToString).ItemArray
                                     newRow("rkvid") = key
-                                    newTable.ImportRow(newRow)
+                                    newTable.Rows.Add(newRow)
                                 End If
                             Next
                             generalInsertedList.Add(row("rkvid").ToString.Substring(0, 6) & "-" & row("kategorie") & "-" & row("beschreibung").ToString)
@@ -596,9 +595,9 @@ Public Class UpdateReportDatasetAlleModule
                         ' Gültige Zuweisungen importieren
                         Dim newRow As DataRow
                         newRow = newTable.NewRow
-                        newRow = generalRKV.Item(row("rkvid").ToString.Substring(0, 6) & "-" & row("kategorie") & "-" & row("beschreibung").ToString)
+                        newRow.ItemArray = generalRKV.Item(row("rkvid").ToString.Substring(0, 6) & "-" & row("kategorie") & "-" & row("beschreibung").ToString).ItemArray
                         newRow("rkvid") = row("rkvid")
-                        newTable.ImportRow(newRow)
+                        newTable.Rows.Add(newRow)
                         newTable.ImportRow(row)
                         doneList.Add(row("rkvid"))
                     Else

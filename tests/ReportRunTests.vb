@@ -217,6 +217,8 @@ Public Class ReportRunTests
         Persons("2001 Anna", "2002 Bert", "2003 Carl")
         Sql("insert into t_objekt (liegid, objid, bez, brand_beauf) values ('100001', '001', 'Amtshaus', '2001'), ('100001', '002', 'Garage', null), ('200002', '003', 'Halle', '2002')",
             "insert into t_brandschutz (liegid, objekt_id, bs_beauf) values ('100001', '000', '2003'), ('200002', '000', '2002')")
+        ' A second general row with the same entry counts once.
+        Sql("insert into t_brandschutz (liegid, objekt_id, bs_beauf) values ('100001', '000', '2003')")
         Open("Objektmanagement", "Objektmanagement", "Verantwortliche Personen")
         Dim report As FReports = Run("objid", "001", "002")
         Assert.Equal("Verantwortliche Personen", report.Text)

@@ -108,6 +108,15 @@ Public Class ReworkTests
         Dim info As DataTable = ReportData(Run(main, "Objektmanagement", "Objekt Kurzinformation"))
         Assert.Equal({"001|Anna;Bernd|Carla|True", "002|Dieter||True", "003|||True"},
                      info.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r("objid"), r("management_int"), r("brand_beauf"), IsDBNull(r("portier")))).ToArray())
+
+        ' Data whose general row follows an object row: it is still expanded, and the data keeps its keys.
+        Dim data As New DataTable
+        data.Columns.AddRange({New DataColumn("rkvid"), New DataColumn("kategorie"), New DataColumn("beschreibung"), New DataColumn("person")})
+        data.Rows.Add("300001-001", "Brandschutz", "Brandschutzbeauftragter", "Carla")
+        data.Rows.Add("300001-000", "Brandschutz", "Brandschutzbeauftragter", "Anna")
+        Dim e As New UpdateReportDataSetEventArgs With {.ReportName = "Verantwortliche Personen", .Data = data, .UpdatedData = data}
+        Assert.Equal({"300001-001|Anna", "300001-001|Carla", "300001-002|Anna", "300001-003|Anna"}, Lines(GarlaRen.UpdateReportDatasetAlleModule.UpdateReportObjektmanagement(Ds, e), "rkvid", "person"))
+        Assert.Equal({"300001-001|Carla", "300001-000|Anna"}, Lines(data, "rkvid", "person"))
     End Sub
 
     <Fact>
