@@ -920,7 +920,8 @@ Public Class ucAusgabe
                         ' add 150 to the sum.
                         Dim sql As String = "select sum(dauer*60+dauermin) as gesmin from t_brandschutzbuch_rundgang where jahr='" & Me.tbJahr.Value.ToString & "'"
                         Dim dtMinToTime As DataTable = m_ds.RunQuery(sql)
-                        If dtMinToTime.Rows.Count > 0 Then
+                        ' A year without tours sums to NULL and keeps the empty text.
+                        If dtMinToTime.Rows.Count > 0 AndAlso Not IsDBNull(dtMinToTime.Rows(0)("gesmin")) Then
                             minToTimeString = minToTime(CSng(dtMinToTime.Rows(0)("gesmin")), True)
                         End If
                         report.ReportParameters.Add(New ReportParameter("RundgangZeitInStunden", minToTimeString))

@@ -209,6 +209,15 @@ Public Class ReportRunTests
         Assert.Equal("Brandschutzbuch - Rundgang Mangel (Summe)", report.Text)
         Assert.Equal({$"{year}|März|2|1|1|Technisch: 2{vbCrLf}|A: 2{vbCrLf}", $"{year}|Mai|1|0|2||"}, Values(report, "jahr", "monatsanzeige", "allerundgaenge", "abgrundgaenge", "gesamtrundgaenge", "summeart", "summeklassifizierung"))
         Assert.Equal($"@jahr={year}", Params(report))
+
+        ' Gesamtübersicht Brandschutzbuch for a year without tours opens with an empty tour time.
+        report.Close()
+        OpenReport(m_Main, "Brandschutzmanagement", "Gesamtübersicht Brandschutzbuch")
+        Find(Of NumericUpDown)(m_Main, "tbJahr").Value = year - 2
+        Click(m_Main, "cmdStartReport")
+        Dim texts As List(Of String) = ReportParameterTexts(ReportWindows().Single())
+        Assert.Contains("RundgangZeitInStunden = ", texts)
+        Assert.Contains($"Jahr = {year - 2}", texts)
     End Sub
 
     <Fact>
