@@ -92,7 +92,7 @@ Public Class FFilterVerwalten
                 ' under it.
                 e.Row.AcceptChanges()
             Catch ex As Exception
-
+                TORTERIO.LogHandler.ShowError(GetType(FFilterVerwalten), "Fehler beim Umbenennen des Filters.", ex)
             End Try
             m_IgnoreEvents = False
         End If
@@ -100,6 +100,9 @@ Public Class FFilterVerwalten
     Private Sub m_dt_RowDeleted(sender As Object, e As DataRowChangeEventArgs)
         If Not m_IgnoreEvents Then
             Try
+                ' AcceptChanges below raises RowChanged for the deleted row; the flag keeps that from
+                ' starting a rename.
+                m_IgnoreEvents = True
                 ' A deleted row only allows reading its Original version; the Current version
                 ' throws.
                 Dim name As Object = e.Row.Item("Name", DataRowVersion.Original)
@@ -107,7 +110,7 @@ Public Class FFilterVerwalten
 
                 m_dt.AcceptChanges()
             Catch ex As Exception
-
+                TORTERIO.LogHandler.ShowError(GetType(FFilterVerwalten), "Fehler beim Löschen des Filters.", ex)
             End Try
             m_IgnoreEvents = False
         End If
