@@ -167,6 +167,7 @@ Public Class FVorlagenVerwalten
         _FVorlageAdd.StartPosition = FormStartPosition.CenterParent
         _FVorlageAdd.Icon = Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
         _FVorlageAdd.ShowDialog()
+        _FVorlageAdd.Dispose()
         ' Rebinding the combo raises SelectedIndexChanged, which reloads the grid and drops any
         ' unsaved ticks.
         LoadBerichtsVorlagen()

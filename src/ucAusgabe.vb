@@ -1242,6 +1242,7 @@ Public Class ucAusgabe
             Form.StartPosition = FormStartPosition.CenterParent
             Form.Icon = Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
             Form.ShowDialog()
+            Form.Dispose()
             ' Reloading rebinds the combo. It selects the "-1" entry again, so the current ticks
             ' stay.
             LoadBerichtsvorlagen()
@@ -1298,6 +1299,7 @@ Public Class ucAusgabe
             Form.StartPosition = FormStartPosition.CenterParent
             Form.Icon = Icon.FromHandle(My.Resources.PlugInIcon.GetHicon)
             Form.ShowDialog()
+            Form.Dispose()
             ' Reloads the list so filters renamed or deleted in the dialog are shown.
             LoadSavedFilter()
         Catch ex As Exception
