@@ -108,6 +108,7 @@ Partial Class FVorlageAdd
         DataGridViewCellStyle1.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(252,Byte),Integer), CType(CType(185,Byte),Integer), CType(CType(151,Byte),Integer))
         DataGridViewCellStyle1.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle1.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgVorlagen.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle1
         Me.dgVorlagen.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.TableLayoutPanel1.SetColumnSpan(Me.dgVorlagen, 2)
         DataGridViewCellStyle2.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
@@ -117,6 +118,7 @@ Partial Class FVorlageAdd
         DataGridViewCellStyle2.SelectionBackColor = System.Drawing.Color.Khaki
         DataGridViewCellStyle2.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle2.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.dgVorlagen.DefaultCellStyle = DataGridViewCellStyle2
         Me.dgVorlagen.EnableHeadersVisualStyles = false
         Me.dgVorlagen.Location = New System.Drawing.Point(6, 40)
         Me.dgVorlagen.Margin = New System.Windows.Forms.Padding(6, 0, 6, 0)
@@ -129,6 +131,7 @@ Partial Class FVorlageAdd
         DataGridViewCellStyle3.SelectionBackColor = System.Drawing.SystemColors.Highlight
         DataGridViewCellStyle3.SelectionForeColor = System.Drawing.SystemColors.HighlightText
         DataGridViewCellStyle3.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgVorlagen.RowHeadersDefaultCellStyle = DataGridViewCellStyle3
         Me.dgVorlagen.RowHeadersWidth = 25
         Me.dgVorlagen.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.dgVorlagen.ShowEditingIcon = false

@@ -162,6 +162,7 @@ Partial Class ucAusgabe
         Me.dgAusgabe.AllowUserToDeleteRows = False
         Me.dgAusgabe.AllowUserToResizeRows = False
         DataGridViewCellStyle5.BackColor = System.Drawing.Color.Cornsilk
+        Me.dgAusgabe.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle5
         Me.dgAusgabe.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
@@ -174,6 +175,7 @@ Partial Class ucAusgabe
         DataGridViewCellStyle6.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(252, Byte), Integer), CType(CType(185, Byte), Integer), CType(CType(151, Byte), Integer))
         DataGridViewCellStyle6.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle6.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgAusgabe.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle6
         Me.dgAusgabe.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.TableLayoutPanel1.SetColumnSpan(Me.dgAusgabe, 2)
         Me.dgAusgabe.ContextMenuStrip = Me.cmnu
@@ -185,6 +187,7 @@ Partial Class ucAusgabe
         DataGridViewCellStyle7.SelectionBackColor = System.Drawing.Color.Khaki
         DataGridViewCellStyle7.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle7.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.dgAusgabe.DefaultCellStyle = DataGridViewCellStyle7
         Me.dgAusgabe.DefaultDateTimeGrouping = CType(6, TORTERIO.ADGV.ADGVFilterMenuDateTimeGrouping)
         Me.dgAusgabe.EnableHeadersVisualStyles = False
         Me.dgAusgabe.Location = New System.Drawing.Point(0, 105)
@@ -198,6 +201,7 @@ Partial Class ucAusgabe
         DataGridViewCellStyle8.SelectionBackColor = System.Drawing.SystemColors.Highlight
         DataGridViewCellStyle8.SelectionForeColor = System.Drawing.SystemColors.HighlightText
         DataGridViewCellStyle8.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgAusgabe.RowHeadersDefaultCellStyle = DataGridViewCellStyle8
         Me.dgAusgabe.RowHeadersWidth = 25
         Me.dgAusgabe.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.dgAusgabe.ShowEditingIcon = False
