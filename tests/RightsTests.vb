@@ -50,6 +50,10 @@ Public Class RightsTests
         Dim log As String = Logged(Sub() rows = Shown("Kunstmanagement", "inventarnr"))
         Assert.Equal({"K1"}, rows)
         Assert.Single(log.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(l) l.StartsWith("ERROR")))
+
+        ' Dokumentenmanagement, opened first, takes its own module policy.
+        User("Dokumentenmanagement 200 +")
+        Assert.DoesNotContain("ERROR", Logged(Sub() Shown("Dokumentenmanagement", "docid")))
     End Sub
 
     <Fact>
