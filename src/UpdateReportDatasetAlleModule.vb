@@ -34,7 +34,7 @@ Public Class UpdateReportDatasetAlleModule
                     Dim BrandBeauf As String = ""
                     Dim Brandvertret_normal As String = ""
                     Dim Brandbeauf_normal As String = ""
-                    Dim Brandvertret_gesondert As String = ""
+                    Dim Brandbeauf_gesondert As String = ""
                     Dim Brandbeauf_bswart As String = ""
 
                     ' Rows with Objekt_ID "000" collect BRAND_BEAUF and BRAND_VERTRET from every
@@ -52,43 +52,42 @@ Public Class UpdateReportDatasetAlleModule
                             Brandvertret_normal = Brandvertret_normal & r("BRAND_vertret") & ";"
                         Next
 
-                        Brandvertret_gesondert = Brandvertret_gesondert & row("bs_bsb_gesondert")
+                        Brandbeauf_gesondert = Brandbeauf_gesondert & row("bs_bsb_gesondert")
                         Brandbeauf_bswart = Brandbeauf_bswart & row("bs_bswart")
 
 
-                        ' This array holds the BRAND_BEAUF numbers; the next one holds the
-                        ' BRAND_VERTRET numbers. RemoveEmptyEntries drops the blanks left by
-                        ' trailing or doubled separators, so "P1;;P2;" gives P1 and P2.
-                        Dim ArrBrVertret_normal() As String = Brandbeauf_normal.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
-                        Dim ArrBrVertret_Gesondert() As String = Brandvertret_normal.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
+                        ' RemoveEmptyEntries drops the blanks left by trailing or doubled
+                        ' separators, so "P1;;P2;" gives P1 and P2.
+                        Dim ArrBrBeauf_normal() As String = Brandbeauf_normal.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
+                        Dim ArrBrVertret_normal() As String = Brandvertret_normal.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
 
                         ' StringDictionary stores keys in lower case, so "p1" and "P1" count as
                         ' one number and the first spelling seen is kept as the value. Values are
                         ' not trimmed, so " P1" and "P1" stay separate. .Values enumerates in
                         ' hash-table order, so the rebuilt list need not keep the stored order.
-                        Dim dctBrand_normal = New System.Collections.Specialized.StringDictionary
-                        Dim dctBrand_Gesondert = New System.Collections.Specialized.StringDictionary
+                        Dim dctBeauf_normal = New System.Collections.Specialized.StringDictionary
+                        Dim dctVertret_normal = New System.Collections.Specialized.StringDictionary
 
-                        Dim ArrBrbeauf As String() = Brandvertret_gesondert.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
+                        Dim ArrBrBeauf_gesondert As String() = Brandbeauf_gesondert.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
                         Dim Arrbswart As String() = Brandbeauf_bswart.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
 
-                        Dim dctBeauf = New System.Collections.Specialized.StringDictionary
+                        Dim dctBeauf_gesondert = New System.Collections.Specialized.StringDictionary
                         Dim dctBswart = New System.Collections.Specialized.StringDictionary
 
 
-                        For Each Vertret_ges As String In ArrBrVertret_normal
-                            If dctBrand_normal.ContainsKey(Vertret_ges) = False Then
-                                dctBrand_normal.Add(Vertret_ges, Vertret_ges)
+                        For Each beauf As String In ArrBrBeauf_normal
+                            If dctBeauf_normal.ContainsKey(beauf) = False Then
+                                dctBeauf_normal.Add(beauf, beauf)
                             End If
                         Next
-                        For Each vertret As String In ArrBrVertret_Gesondert
-                            If dctBrand_Gesondert.ContainsKey(vertret) = False Then
-                                dctBrand_Gesondert.Add(vertret, vertret)
+                        For Each vertret As String In ArrBrVertret_normal
+                            If dctVertret_normal.ContainsKey(vertret) = False Then
+                                dctVertret_normal.Add(vertret, vertret)
                             End If
                         Next
 
-                        For Each beauftr As String In ArrBrbeauf
-                            If dctBeauf.ContainsKey(beauftr) = False Then dctBeauf.Add(beauftr, beauftr)
+                        For Each beauftr As String In ArrBrBeauf_gesondert
+                            If dctBeauf_gesondert.ContainsKey(beauftr) = False Then dctBeauf_gesondert.Add(beauftr, beauftr)
                         Next
 
                         For Each bsWart As String In Arrbswart
@@ -99,18 +98,18 @@ Public Class UpdateReportDatasetAlleModule
                         ' emptied before rebuilding.
                         Brandbeauf_normal = ""
                         Brandvertret_normal = ""
-                        Brandvertret_gesondert = ""
+                        Brandbeauf_gesondert = ""
                         Brandbeauf_bswart = ""
 
-                        For Each vertreter_norm As String In dctBrand_normal.Values
-                            Brandbeauf_normal = Brandbeauf_normal & vertreter_norm & ";"
+                        For Each beauf As String In dctBeauf_normal.Values
+                            Brandbeauf_normal = Brandbeauf_normal & beauf & ";"
                         Next
-                        For Each beauf As String In dctBrand_Gesondert.Values
-                            Brandvertret_normal = Brandvertret_normal & beauf & ";"
+                        For Each vertret As String In dctVertret_normal.Values
+                            Brandvertret_normal = Brandvertret_normal & vertret & ";"
                         Next
 
-                        For Each beauf_ges As String In dctBeauf.Values
-                            Brandvertret_gesondert = Brandvertret_gesondert & beauf_ges & ";"
+                        For Each beauf_ges As String In dctBeauf_gesondert.Values
+                            Brandbeauf_gesondert = Brandbeauf_gesondert & beauf_ges & ";"
                         Next
 
                         For Each swart As String In dctBswart.Values
@@ -123,7 +122,7 @@ Public Class UpdateReportDatasetAlleModule
                         BrandVertret = TORTERIO.BLL.FMPerson.PNRs2Names(m_ds, Brandvertret_normal, ";")
 
 
-                        Brandvertret_gesondert = TORTERIO.BLL.FMPerson.PNRs2Names(m_ds, Brandvertret_gesondert, ";")
+                        Brandbeauf_gesondert = TORTERIO.BLL.FMPerson.PNRs2Names(m_ds, Brandbeauf_gesondert, ";")
                         Brandbeauf_bswart = TORTERIO.BLL.FMPerson.PNRs2Names(m_ds, Brandbeauf_bswart, ";")
 
 
@@ -132,7 +131,7 @@ Public Class UpdateReportDatasetAlleModule
                         ' BSWart column come from the row itself, with duplicates removed.
                         row("BS_Beauf") = BrandBeauf
                         row("BS_Beauf_STV") = BrandVertret
-                        row("BS_BSB_gesondert") = Brandvertret_gesondert
+                        row("BS_BSB_gesondert") = Brandbeauf_gesondert
                         row("bs_BSWArt") = Brandbeauf_bswart
 
                     End If
@@ -145,7 +144,7 @@ Public Class UpdateReportDatasetAlleModule
                     For Each row As DataRow In e.UpdatedData.Rows
                         Dim Brandvertret_norm As String = ""
                         Dim Brandbeauf_norm As String = ""
-                        Dim Brandvertret_gesondert As String = ""
+                        Dim Brandbeauf_gesondert As String = ""
                         Dim Brandbeauf_bswart As String = ""
                         ' The trailing separator turns the single number into a one-entry list.
                         row("ident") = TORTERIO.BLL.FMPerson.PNRs2Names(m_ds, (row("pnr") & ";"), ";")
@@ -164,38 +163,36 @@ Public Class UpdateReportDatasetAlleModule
                             Brandvertret_norm = Brandvertret_norm & r("BRAND_vertret") & ";"
                         Next
 
-                        Brandvertret_gesondert = Brandvertret_gesondert & row("bs_bsb_gesondert")
+                        Brandbeauf_gesondert = Brandbeauf_gesondert & row("bs_bsb_gesondert")
                         Brandbeauf_bswart = Brandbeauf_bswart & row("bs_bswart")
 
 
-                        ' ArrBrVertret holds the BRAND_VERTRET numbers and Arrvert_ges holds the
-                        ' BRAND_BEAUF numbers.
                         Dim ArrBrVertret() As String = Brandvertret_norm.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
-                        Dim Arrvert_ges() As String = Brandbeauf_norm.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
+                        Dim ArrBrBeauf() As String = Brandbeauf_norm.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
 
-                        Dim dctBrand = New System.Collections.Specialized.StringDictionary
-                        Dim dctBrand_vert_ges = New System.Collections.Specialized.StringDictionary
+                        Dim dctVertret = New System.Collections.Specialized.StringDictionary
+                        Dim dctBeauf = New System.Collections.Specialized.StringDictionary
 
 
-                        Dim ArrBrbeauf As String() = Brandvertret_gesondert.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
+                        Dim ArrBrBeauf_gesondert As String() = Brandbeauf_gesondert.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
                         Dim Arrbswart As String() = Brandbeauf_bswart.Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
 
-                        Dim dctBeauf = New System.Collections.Specialized.StringDictionary
+                        Dim dctBeauf_gesondert = New System.Collections.Specialized.StringDictionary
                         Dim dctBswart = New System.Collections.Specialized.StringDictionary
 
                         For Each Vertret As String In ArrBrVertret
-                            If dctBrand.ContainsKey(Vertret) = False Then
-                                dctBrand.Add(Vertret, Vertret)
+                            If dctVertret.ContainsKey(Vertret) = False Then
+                                dctVertret.Add(Vertret, Vertret)
                             End If
                         Next
-                        For Each ver_ges As String In Arrvert_ges
-                            If dctBrand_vert_ges.ContainsKey(ver_ges) = False Then
-                                dctBrand_vert_ges.Add(ver_ges, ver_ges)
+                        For Each beauf As String In ArrBrBeauf
+                            If dctBeauf.ContainsKey(beauf) = False Then
+                                dctBeauf.Add(beauf, beauf)
                             End If
                         Next
 
-                        For Each beauftr As String In ArrBrbeauf
-                            If dctBeauf.ContainsKey(beauftr) = False Then dctBeauf.Add(beauftr, beauftr)
+                        For Each beauftr As String In ArrBrBeauf_gesondert
+                            If dctBeauf_gesondert.ContainsKey(beauftr) = False Then dctBeauf_gesondert.Add(beauftr, beauftr)
                         Next
 
                         For Each bsWart As String In Arrbswart
@@ -204,18 +201,18 @@ Public Class UpdateReportDatasetAlleModule
 
                         Brandbeauf_norm = ""
                         Brandvertret_norm = ""
-                        Brandvertret_gesondert = ""
+                        Brandbeauf_gesondert = ""
                         Brandbeauf_bswart = ""
 
-                        For Each vertreter As String In dctBrand.Values
+                        For Each vertreter As String In dctVertret.Values
                             Brandvertret_norm = Brandvertret_norm & vertreter & ";"
                         Next
-                        For Each vert_ges As String In dctBrand_vert_ges.Values
-                            Brandbeauf_norm = Brandbeauf_norm & vert_ges & ";"
+                        For Each beauf As String In dctBeauf.Values
+                            Brandbeauf_norm = Brandbeauf_norm & beauf & ";"
                         Next
 
-                        For Each beauf_ges As String In dctBeauf.Values
-                            Brandvertret_gesondert = Brandvertret_gesondert & beauf_ges & ";"
+                        For Each beauf_ges As String In dctBeauf_gesondert.Values
+                            Brandbeauf_gesondert = Brandbeauf_gesondert & beauf_ges & ";"
                         Next
 
                         For Each swart As String In dctBswart.Values
@@ -225,19 +222,19 @@ Public Class UpdateReportDatasetAlleModule
 
                         Brandvertret_norm = TORTERIO.BLL.FMPerson.PNRs2Names(m_ds, Brandvertret_norm, ";")
                         Brandbeauf_norm = TORTERIO.BLL.FMPerson.PNRs2Names(m_ds, Brandbeauf_norm, ";")
-                        Brandvertret_gesondert = TORTERIO.BLL.FMPerson.PNRs2Names(m_ds, Brandvertret_gesondert, ";")
+                        Brandbeauf_gesondert = TORTERIO.BLL.FMPerson.PNRs2Names(m_ds, Brandbeauf_gesondert, ";")
                         Brandbeauf_bswart = TORTERIO.BLL.FMPerson.PNRs2Names(m_ds, Brandbeauf_bswart, ";")
 
                         ' The same four texts go into both column sets; the _obj and IDENT columns
                         ' carry identical values.
                         row("BS_Beauf") = Brandbeauf_norm
                         row("BS_Beauf_STV") = Brandvertret_norm
-                        row("BS_BSB_gesondert") = Brandvertret_gesondert
+                        row("BS_BSB_gesondert") = Brandbeauf_gesondert
                         row("bs_BSWArt") = Brandbeauf_bswart
 
                         row("BS_Beauf_obj") = Brandbeauf_norm
                         row("BS_Beauf_STV_obj") = Brandvertret_norm
-                        row("BS_IDENT_Ges") = Brandvertret_gesondert
+                        row("BS_IDENT_Ges") = Brandbeauf_gesondert
                         row("BS_IDENT_bswart") = Brandbeauf_bswart
 
                     Next
@@ -267,13 +264,13 @@ Public Class UpdateReportDatasetAlleModule
                     Dim row As DataRow
 
                     If Not IsDBNull(r("Brand_beauf")) Then
-                        For Each bBeaut As String In r("Brand_beauf").Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
+                        For Each bBeauf As String In r("Brand_beauf").Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
                             ' One query per number. The left join gives one row per training
                             ' record, and a person without training gets one row with empty
                             ' training fields. A number with no t_fms_person row produces no line
                             ' at all. Only this query uses DISTINCT, so identical training rows
                             ' collapse for Bsb but repeat for the other roles.
-                            Dim dt As DataTable = m_ds.RunQuery("select distinct rtrim(ident) as ident,t_fms_person.pnr,schulungsname,schulungsdt,objecttype from t_fms_person left join t_brandschutz_schulung on t_fms_person.pnr = t_brandschutz_schulung.pnr where t_fms_person.pnr='" & SqlWert(bBeaut) & "'")
+                            Dim dt As DataTable = m_ds.RunQuery("select distinct rtrim(ident) as ident,t_fms_person.pnr,schulungsname,schulungsdt,objecttype from t_fms_person left join t_brandschutz_schulung on t_fms_person.pnr = t_brandschutz_schulung.pnr where t_fms_person.pnr='" & SqlWert(bBeauf) & "'")
 
                             If dt.Rows.Count > 0 Then
                                 For Each row_ As DataRow In dt.Rows
@@ -341,8 +338,8 @@ Public Class UpdateReportDatasetAlleModule
                     End If
 
                     If Not IsDBNull(r("BS_BSB_gesondert")) Then
-                        For Each bVertreter As String In r("BS_BSB_gesondert").Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
-                            Dim dt As DataTable = m_ds.RunQuery("select rtrim(ident) as ident,t_fms_person.pnr,schulungsname,schulungsdt,objecttype from t_fms_person left join t_brandschutz_schulung on t_fms_person.pnr = t_brandschutz_schulung.pnr where t_fms_person.pnr='" & SqlWert(bVertreter) & "'")
+                        For Each bGesondert As String In r("BS_BSB_gesondert").Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
+                            Dim dt As DataTable = m_ds.RunQuery("select rtrim(ident) as ident,t_fms_person.pnr,schulungsname,schulungsdt,objecttype from t_fms_person left join t_brandschutz_schulung on t_fms_person.pnr = t_brandschutz_schulung.pnr where t_fms_person.pnr='" & SqlWert(bGesondert) & "'")
 
                             If dt.Rows.Count > 0 Then
                                 For Each row_ As DataRow In dt.Rows
@@ -544,15 +541,15 @@ Public Class UpdateReportDatasetAlleModule
                 Dim allRkvList As New List(Of String)
                 For Each allrkv As String In generalRKV.Keys
                     'ergänzen/erzeugen der allgemeinen RKV Datensätze auf Objektebenen
-                    Dim RkV = allrkv.ToString.Split("-")
+                    Dim RkV = allrkv.Split("-")
                     'auslesen der Objekte die Zuweisungen enthalten müssen
                     Dim sql As String = "select objid,liegid from t_objekt where liegid='" & SqlWert(RkV(0)) & "'"
                     Dim tObjekte As DataTable = m_ds.RunQuery(sql)
-                    For Each rz As DataRow In tObjekte.Rows
+                    For Each objekt As DataRow In tObjekte.Rows
                         ' Entries take the form LIEGID-objid so that they compare directly with
                         ' rkvid values.
                         ' A LIEGID with general rows in several categories lists its objects once.
-                        If Not allRkvList.Contains(rz("liegid") & "-" & rz("objid")) Then allRkvList.Add(rz("liegid") & "-" & rz("objid"))
+                        If Not allRkvList.Contains(objekt("liegid") & "-" & objekt("objid")) Then allRkvList.Add(objekt("liegid") & "-" & objekt("objid"))
                     Next
                 Next
                 ' suchen der gesuchten Kombinationen
@@ -563,8 +560,7 @@ Public Class UpdateReportDatasetAlleModule
                     If Not generalRkvList.Contains(key) Then missingList.Add(key)
                 Next
                 ' Import vorbereiten
-                Dim newTable As New DataTable
-                newTable = originalTable.Clone
+                Dim newTable As DataTable = originalTable.Clone
                 Dim generalInsertedList As New List(Of String)
                 For Each row As DataRow In e.Data.Rows
 
@@ -574,13 +570,12 @@ Public Class UpdateReportDatasetAlleModule
                     If row("rkvid").ToString.Substring(7, 3) = "000" Then
                         ' allgemeine Datensätze importieren wenn keine Zuweisung vorhanden ist
                         Dim newRow As DataRow
-                        newRow = newTable.NewRow
                         ' Each general entry is expanded only once, even if several general rows
                         ' share the same key.
                         If Not generalInsertedList.Contains(row("rkvid").ToString.Substring(0, 6) & "-" & row("kategorie") & "-" & row("beschreibung").ToString) Then
                             'Neue Zuweisungen aus AllgemeinRKV erzeugen
                             For Each key As String In missingList
-                                If row("rkvid").ToString.Substring(0, 6) = key.ToString.Substring(0, 6) Then
+                                If row("rkvid").ToString.Substring(0, 6) = key.Substring(0, 6) Then
                                     newRow = newTable.NewRow
                                     ' generalRKV holds the rows of e.Data themselves, so the new row
                                     ' takes a copy of their values and e.Data keeps its keys.
