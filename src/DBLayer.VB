@@ -315,25 +315,25 @@ Public Class DBLayer
 
                 Dim mRow As DataRow = MyTable.Rows(0)
                 If Not mRow("klappe").ToString = String.Empty Then
-                    tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("Telnr", CStr(MyTable.Rows(0)("hauptnrbez").ToString & " " & MyTable.Rows(0)("klappe").ToString)))
-                    tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("TelnrVisible", CType(True, String)))
+                    tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("Telnr", MyTable.Rows(0)("hauptnrbez").ToString & " " & MyTable.Rows(0)("klappe").ToString))
+                    tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("TelnrVisible", "True"))
                 Else
                     tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("Telnr", ""))
-                    tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("TelnrVisible", CType(False, String)))
+                    tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("TelnrVisible", "False"))
                 End If
 
                 If Not mRow("email").ToString = String.Empty Then
-                    tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("Email", CStr(MyTable.Rows(0)("email").ToString)))
-                    tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("EmailVisible", CType(True, String)))
+                    tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("Email", MyTable.Rows(0)("email").ToString))
+                    tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("EmailVisible", "True"))
                 Else
                     tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("Email", ""))
-                    tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("EmailVisible", CType(False, String)))
+                    tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("EmailVisible", "False"))
                 End If
             Else
                 tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("Telnr", ""))
                 tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("Email", ""))
-                tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("TelnrVisible", CType(False, String)))
-                tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("EmailVisible", CType(False, String)))
+                tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("TelnrVisible", "False"))
+                tRepform.ReportParameters.Add(New Microsoft.Reporting.WinForms.ReportParameter("EmailVisible", "False"))
             End If
 
         Catch ex As Exception
@@ -424,7 +424,7 @@ Public Class DBLayer
     End Function
 
 
-    Public Shared Function UpdateBerichtsorlage(ByVal ds As TORTERIODataSource, ByVal dr As DataRow, ByVal UserID As Integer) As Boolean
+    Public Shared Function UpdateBerichtsvorlage(ByVal ds As TORTERIODataSource, ByVal dr As DataRow, ByVal UserID As Integer) As Boolean
         Try
             Dim Abfrage As String = ""
             Abfrage = "update T_FM_BERICHTE_VORLAGEN " & vbCrLf

@@ -43,7 +43,7 @@ Public Class FVorlageAdd
     End Try
   End Sub
 
-  Private Sub dgNorm_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgVorlagen.CellContentClick
+  Private Sub dgVorlagen_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgVorlagen.CellContentClick
     Try
       ' Header clicks report index -1 and are ignored.
       If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
@@ -62,7 +62,7 @@ Public Class FVorlageAdd
     End Try
   End Sub
 
-  Private Sub dgNorm_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgVorlagen.CellValueChanged
+  Private Sub dgVorlagen_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgVorlagen.CellValueChanged
     cmdSave.Enabled = True
   End Sub
 
@@ -74,7 +74,7 @@ Public Class FVorlageAdd
         ' Only edited rows are written; inserts and deletes go straight to DBLayer elsewhere.
         If dr.RowState = DataRowState.Modified Then
           ' If an update throws, earlier rows stay written and Save stays enabled.
-          DBLayer.UpdateBerichtsorlage(m_ds, dr, DRARALIOSecurityProvider.CurrentUser.ID)
+          DBLayer.UpdateBerichtsvorlage(m_ds, dr, DRARALIOSecurityProvider.CurrentUser.ID)
         End If
       Next
       MsgBox("Speichern erfolgreich", MsgBoxStyle.Information)
@@ -112,7 +112,7 @@ Public Class FVorlageAdd
 
   End Sub
 
-  Private Sub tbNorm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles tbVorlage.KeyDown
+  Private Sub tbVorlage_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles tbVorlage.KeyDown
     If e.KeyCode = Keys.Enter Then
       ' Enter in the name box adds the template.
       cmdAdd.PerformClick()

@@ -136,11 +136,11 @@ Public Class FVorlagenVerwalten
             ' Each template keeps one row. It is inserted the first time and updated after that.
             If m_ds.RunQuery(commandQuery).Rows.Count = 0 Then
                 ' Doubling single quotes keeps the list inside the SQL string literal.
-                Dim strubddungQuery As String = "insert into T_FM_BERICHTE_ZUW (rkvids,vorlagenrefid) values('" & rkvIDs.Replace("'", "''") & "'," & CInt(cmbVorlage.SelectedValue) & ")"
-                m_ds.ExcecuteNonQuery(strubddungQuery)
+                Dim saveQuery As String = "insert into T_FM_BERICHTE_ZUW (rkvids,vorlagenrefid) values('" & rkvIDs.Replace("'", "''") & "'," & CInt(cmbVorlage.SelectedValue) & ")"
+                m_ds.ExcecuteNonQuery(saveQuery)
             Else
-                Dim strubddungQuery As String = "update T_FM_BERICHTE_ZUW set rkvids='" & rkvIDs.Replace("'", "''") & "' where vorlagenrefid=" & CInt(cmbVorlage.SelectedValue)
-                m_ds.ExcecuteNonQuery(strubddungQuery)
+                Dim saveQuery As String = "update T_FM_BERICHTE_ZUW set rkvids='" & rkvIDs.Replace("'", "''") & "' where vorlagenrefid=" & CInt(cmbVorlage.SelectedValue)
+                m_ds.ExcecuteNonQuery(saveQuery)
             End If
             MsgBox("Speichern erfolgreich", MsgBoxStyle.Information)
             ' Save stays disabled until the next cell change.
