@@ -33,7 +33,7 @@ Public Class BerichtMain
     ''' and refills it, and the tree shows its modules in the order it enumerates them.
     ''' </summary>
     Public Shared m_DicModule As New Dictionary(Of String, DataRow)
-    Private Sub FLMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub BerichtMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' LoadModule has to fill m_DicModule before LoadTreeBericht reads it.
         LoadHeader()
         LoadBerechtigung()
@@ -71,7 +71,7 @@ Public Class BerichtMain
             dtModulliste.Columns.Add("Modulname")
             dtModulliste.Columns.Add("ReportPrefix")
             dtModulliste.Columns.Add("Enum", GetType(EnumModulname))
-            Dim rowModulname As DataRow = dtModulliste.NewRow
+            Dim rowModulname As DataRow
             If verfuegbareModule.Contains("AFBManagement") Then
                 rowModulname = dtModulliste.NewRow
                 rowModulname("Modulname") = "AFBManagement"
@@ -313,7 +313,7 @@ Public Class BerichtMain
         RemoveHandler Me.trvReport.AfterSelect, AddressOf Me.trvReport_AfterSelect
         ' An empty search text is skipped because every string contains the empty string, so every
         ' node would be highlighted.
-        If tbNodeSearch.Text.ToString <> String.Empty Then
+        If tbNodeSearch.Text <> String.Empty Then
             FindKnotenRekursion(trvReport.Nodes)
         End If
         AddHandler Me.trvReport.AfterSelect, AddressOf Me.trvReport_AfterSelect
@@ -327,7 +327,7 @@ Public Class BerichtMain
 
             For Each nodeEnum In trv
                 ' BACKGROUND
-                If nodeEnum.Text.ToString.ToLower.Contains(tbNodeSearch.Text.ToString.ToLower) = True Then
+                If nodeEnum.Text.ToLower.Contains(tbNodeSearch.Text.ToLower) = True Then
                     nodeEnum.Expand()
                     nodeEnum.BackColor = Color.LightBlue
                     Me.trvReport.SelectedNode = nodeEnum
@@ -355,7 +355,7 @@ Public Class BerichtMain
         ' Enter runs the same search as the "Suche starten" menu entry, with the same detach and
         ' reattach of AfterSelect.
         If e.KeyValue = Keys.Enter Then
-            If tbNodeSearch.Text.ToString <> String.Empty Then
+            If tbNodeSearch.Text <> String.Empty Then
                 RemoveHandler Me.trvReport.AfterSelect, AddressOf Me.trvReport_AfterSelect
                 FindKnotenRekursion(trvReport.Nodes)
                 AddHandler Me.trvReport.AfterSelect, AddressOf Me.trvReport_AfterSelect

@@ -83,7 +83,7 @@ Public Class ucAusgabe
         End Try
     End Sub
 
-    Private Sub ucLiegenschaft_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub ucAusgabe_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             Me.lbBericht.Text = "Berichtname: " & BerichtMain.Berichtsname
             Me.lbUeberschrift.Text = "Modul: " & m_drBerichtsInfo("Modulname")
@@ -487,11 +487,11 @@ Public Class ucAusgabe
                             ' rights, unless that policy is also at 9999, in which case every row
                             ' stays.
                             If m_secPolicy.GroupLevel < 9999 Then
-                                secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend(ProvidedNameBrandschutz, dr("LIEGID").ToString & "")
+                                secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend(ProvidedNameBrandschutz, dr("LIEGID").ToString)
                                 If Not secPolicy.AllowRead Then toRemove.Add(dr)
                             ElseIf m_secPolicyBrandschutzbuch.GroupLevel < 9999 Then
                                 'nur bei 9999 die Brandschutzbuch-Rechte berücksichtigen
-                                secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend(ProvidedNameBrandschutzbuch, dr("LIEGID").ToString & "")
+                                secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend(ProvidedNameBrandschutzbuch, dr("LIEGID").ToString)
                                 If Not secPolicy.AllowRead Then toRemove.Add(dr)
                             End If
 
@@ -549,7 +549,7 @@ Public Class ucAusgabe
                         ElseIf m_EnumModulname = EnumModulname.Mietflaechenmanagement Then
                             ' Trailing dashes are cut before the lookup, e.g. "12345--" becomes
                             ' "12345".
-                            secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend(ProvidedNameMiete, dr("rkv_id").ToString.TrimEnd("-"c) & "")
+                            secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend(ProvidedNameMiete, dr("rkv_id").ToString.TrimEnd("-"c))
                             If Not secPolicy.AllowRead Then toRemove.Add(dr)
 
                         ElseIf m_EnumModulname = EnumModulname.Objektmanagement Then
@@ -561,7 +561,7 @@ Public Class ucAusgabe
                             If Not secPolicy.AllowRead Then toRemove.Add(dr)
 
                         ElseIf m_EnumModulname = EnumModulname.Personendatenverwaltung Then
-                            Dim allowed As Boolean = True
+                            Dim denied As Boolean = True
                             ' The trailing comma is trimmed before splitting, e.g. "100,200,"
                             ' gives {"100","200"}. The row stays as soon as one of these ids
                             ' grants read.
@@ -569,13 +569,13 @@ Public Class ucAusgabe
                             For Each s As String In arrLiegids
                                 secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend(ProvidedNamePerson, s)
                                 If secPolicy.AllowRead Then
-                                    allowed = False
+                                    denied = False
                                     Exit For
                                 End If
                             Next
-                            ' allowed is still True only when no id in the list granted read, and
+                            ' denied is still True only when no id in the list granted read, and
                             ' then the row is removed.
-                            If allowed Then
+                            If denied Then
                                 toRemove.Add(dr)
                             End If
 
@@ -618,7 +618,7 @@ Public Class ucAusgabe
                                     'Wenn eine Belegung besteht, auf denen die Liegenschaft ist entfernen
                                     toRemove.Add(dr)
                                 Else
-                                    secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend(ProvidedNameSchluessel, dr("LIEG_ID").ToString & "")
+                                    secPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend(ProvidedNameSchluessel, dr("LIEG_ID").ToString)
                                     If Not secPolicy.AllowRead Then toRemove.Add(dr)
                                 End If
                             End If
@@ -784,9 +784,7 @@ Public Class ucAusgabe
         Try
             Dim view As System.Data.DataRowView = CType(Me.dgAusgabe.Rows(e.RowIndex).DataBoundItem, System.Data.DataRowView)
             Dim cbCell As DataGridViewComboBoxCell = CType(Me.dgAusgabe.Rows(e.RowIndex).Cells(Spalte), DataGridViewComboBoxCell)
-            Dim dtCombo As New DataGridViewComboBoxColumn
-            Dim dt As New DataTable
-            dt = SetComboDatatable(BerID, CStr(view(SpalteLieg)))
+            Dim dt As DataTable = SetComboDatatable(BerID, CStr(view(SpalteLieg)))
 
             cbCell.DisplayMember = "Name"
             cbCell.ValueMember = "ID"
@@ -803,7 +801,7 @@ Public Class ucAusgabe
                 Next
                 ' Items holds DataRowViews, and item(0) is the ID column, so the cell receives the
                 ' version id as text.
-                cbCell.Value = cbCell.Items(index).[item](0).ToString()
+                cbCell.Value = cbCell.Items(index).Item(0).ToString()
             End If
         Catch ex As Exception
             TORTERIO.LogHandler.ShowError(GetType(ucAusgabe), "Fehler " & ControlChars.NewLine & ex.Message, ex)
@@ -1015,7 +1013,7 @@ Public Class ucAusgabe
                     End If
                     report.SQLParameters.Add("@rkvids", liegs)
                     report.SQLParameters.Add("@inventarids", inventarids)
-                    report.SQLParameters.Add("@startyear", CStr(2000))
+                    report.SQLParameters.Add("@startyear", "2000")
                 ElseIf m_EnumModulname = EnumModulname.Kostenmanagement Then
                     For Each zeile As DataGridViewRow In Me.dgAusgabe.Rows
                         If Not IsDBNull(zeile.Cells("colCHK").Value) AndAlso zeile.Cells("colCHK").Value = True Then
@@ -1085,7 +1083,7 @@ Public Class ucAusgabe
 
                     ' The object combo is enabled only when every ticked row had an empty liegid.
                     ' Then liegs is "''" and becomes empty once the quotes are removed.
-                    If liegs.ToString.Replace("'", "") = String.Empty Then
+                    If liegs.Replace("'", "") = String.Empty Then
                         report.ComboObjEnabled = True
                     Else
                         report.ComboObjEnabled = False
@@ -1103,7 +1101,7 @@ Public Class ucAusgabe
                             report.RunReport()
                         End If
                     Next
-                    If liegs.ToString.Replace("'", "") = String.Empty Then
+                    If liegs.Replace("'", "") = String.Empty Then
                         report.ComboObjEnabled = True
                     Else
                         report.ComboObjEnabled = False
