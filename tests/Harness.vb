@@ -109,7 +109,7 @@ Public Module Harness
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Types the text into the cell's editing control (a combo: picks the entry shown so) and ends the cell's edit (the row's edit stays open, as after typing).</summary>
+    ''' <summary>Types the text into the cell's editing control (a combo: picks the entry shown so) and ends the cell's edit.</summary>
     Public Sub EditCell(ByVal grid As DataGridView, ByVal row As Integer, ByVal columnName As String, ByVal text As String)
         grid.CurrentCell = grid.Rows(row).Cells(columnName)
         grid.BeginEdit(True)

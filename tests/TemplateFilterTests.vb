@@ -229,4 +229,30 @@ Public Class TemplateFilterTests
         Assert.Equal("Erster:1:adresse=X Erster:1:objekttyp=A Eins:2:objekttyp=C", Stored())
         Assert.Equal("Bitte wählen...;Erster", Items(Find(Of ComboBox)(main, "cmbFilter")))
     End Sub
+
+    <Fact>
+    Public Sub FilterVerwaltenRenamesOnlyTheEditedFilterOfASortedList()
+        Dim main As GarlaRen.BerichtMain = Nothing
+        OpenPanel(main)
+        SavedFilters({"Zwei Spalten", 1, "objekttyp", "A"}, {"Zwei Spalten", 1, "adresse", "X"}, {"Schulfilter", 1, "objekttyp", "B"}, {"Nur Amtshaus", 1, "objekttyp", "C"})
+        Dim seen As New List(Of String), errors As New List(Of Exception)
+        Dim verwalten As Action(Of Form) = Drive(errors, Sub(f)
+                                                             Dim grid As DataGridView = Find(Of DataGridView)(f, "dgFilter")
+                                                             ClickHeader(grid, "colName")
+                                                             ClickHeader(grid, "colName")
+                                                             seen.Add(String.Join(";", Column(grid, "colName")))
+                                                             ' Return while the cell is still being edited.
+                                                             grid.CurrentCell = grid.Rows(RowOf(grid, "colName", "Zwei Spalten")).Cells("colName")
+                                                             grid.BeginEdit(True)
+                                                             grid.EditingControl.Text = "Schule Nord"
+                                                             Raise(grid, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                                                             seen.Add(String.Join(";", Column(grid, "colName")))
+                                                         End Sub)
+
+        WithDialogs(Sub() MenuClick(Menu(main, "cmdVerwaltung"), "cmnuFilterVerwalten"), verwalten)
+        Assert.Empty(errors)
+        Assert.Equal({"Zwei Spalten;Schulfilter;Nur Amtshaus", "Schulfilter;Schule Nord;Nur Amtshaus"}, seen)
+        Assert.Equal("Nur Amtshaus:1:objekttyp=C Schule Nord:1:adresse=X Schule Nord:1:objekttyp=A Schulfilter:1:objekttyp=B", Stored())
+        Assert.Equal("Bitte wählen...;Nur Amtshaus;Schule Nord;Schulfilter", Items(Find(Of ComboBox)(main, "cmbFilter")))
+    End Sub
 End Class

@@ -1,5 +1,5 @@
-' Stand-in for the host's grid controls (not the real host): a grid with a column filter and a
-' search box that filters the grid's rows.
+' Stand-in for the host's grid controls (not the real host): the host's grid, a grid with a column
+' filter and a search box that filters the grid's rows.
 Namespace TORTERIO.ADGV
     <Flags>
     Public Enum ADGVColumnHeaderCellBehavior
@@ -24,7 +24,7 @@ Namespace TORTERIO.ADGV
     ''' lifts the filter of a filtered column.
     ''' </summary>
     Public Class AdvancedDataGridView
-        Inherits DataGridView
+        Inherits TORTERIO_DataGridView
 
         Private ReadOnly m_Filter As New Dictionary(Of String, String)
         Friend Property SearchFilter As String = ""
@@ -100,6 +100,32 @@ Namespace TORTERIO.ADGV
 End Namespace
 
 Namespace TORTERIO
+    ''' <summary>
+    ''' The host's grid. Mono's grid writes an edited value to its row while the cell is still being
+    ''' edited, and takes the cell it goes to before it ends the edit. Where the value moves the row
+    ''' in a sorted view, it would go on with rows that are gone and write the value again to the row
+    ''' then in that place. Here the edit ends before the grid takes the cell it goes to, and the row
+    ''' takes the value once the cell's edit has ended.
+    ''' </summary>
+    Public Class TORTERIO_DataGridView
+        Inherits DataGridView
+
+        Protected Overrides Function SetCurrentCellAddressCore(ByVal columnIndex As Integer, ByVal rowIndex As Integer, ByVal setAnchorCellAddress As Boolean, ByVal validateCurrentCell As Boolean, ByVal throughMouseClick As Boolean) As Boolean
+            If rowIndex >= 0 AndAlso New Point(columnIndex, rowIndex) <> CurrentCellAddress AndAlso Not EndEdit() Then Return False
+            Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
+        End Function
+
+        Protected Overrides Sub OnCellValidated(ByVal e As DataGridViewCellEventArgs)
+            MyBase.OnCellValidated(e)
+            TryCast(Rows(e.RowIndex).DataBoundItem, ComponentModel.IEditableObject)?.BeginEdit()
+        End Sub
+
+        Protected Overrides Sub OnCellEndEdit(ByVal e As DataGridViewCellEventArgs)
+            MyBase.OnCellEndEdit(e)
+            TryCast(Rows(e.RowIndex).DataBoundItem, ComponentModel.IEditableObject)?.EndEdit()
+        End Sub
+    End Class
+
     ''' <summary>
     ''' Search box: typed text keeps the grid's rows in which a shown column contains it, together
     ''' with the grid's column filter; FilterLabel shows how many rows are shown.

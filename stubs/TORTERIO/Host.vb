@@ -38,10 +38,6 @@ Namespace TORTERIO
     Public Class TORTERIO_TreeView
         Inherits TreeView
     End Class
-
-    Public Class TORTERIO_DataGridView
-        Inherits DataGridView
-    End Class
 End Namespace
 
 Namespace TORTERIO.TORTERIO_Theming
